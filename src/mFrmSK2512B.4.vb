@@ -1,0 +1,524 @@
+Partial Public Class mFrmSK2512B
+    Inherits System.Windows.Forms.Form
+
+
+    ''' <summary>
+    ''' Returns False after showing message 20 when the write fails, so the caller can stop writing
+    ''' further lines.
+    ''' </summary>
+    Private Function FncCSV_Write(ByVal strData As String) As Boolean
+        Dim blnDataSet As Boolean = True
+
+        If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData) = True Then
+
+        Else
+            With gobjCommDB
+                If .FncGET_MSG(20, 20) = True Then
+                    MsgBox(.mstrMsg_1)
+                End If
+            End With
+
+            blnDataSet = False
+        End If
+
+        FncCSV_Write = blnDataSet
+    End Function
+
+#Region "メモリーテーブル書込処理関連サブルーチン"
+
+    ''' <summary>
+    ''' Rows seeded here already have their names, so later data for these departments adds into
+    ''' them. Departments not seeded get their name from gFnc部門名称取得 when they are inserted.
+    ''' </summary>
+    Private Sub subdtbbumon_sub_To_dtbMain_Syori()
+        Dim i As Integer
+        Dim drwSub_Row As DataRow
+        Dim drwMain_Row As DataRow
+
+        '処理部門分のメモリテーブルへの書込
+        For i = 0 To gdtbBumon_Sub.Rows.Count - 1
+
+            drwSub_Row = gdtbBumon_Sub.Rows(i)
+
+            drwMain_Row = gdtbMain.NewRow
+
+            ' Departments below 90 get SUB 0 and the rest get SUB 1. subMain_Insert repeats this
+            ' rule, so change both together.
+            If CType(drwSub_Row("BUMON"), Integer) < 90 Then
+                drwMain_Row("SUB") = 0
+            Else
+                drwMain_Row("SUB") = 1
+            End If
+
+            drwMain_Row("BUMON") = CType(drwSub_Row("BUMON"), Integer)
+            drwMain_Row("Name") = CType(drwSub_Row("BUMON_NM"), String)
+
+            gdtbMain.Rows.Add(drwMain_Row)
+        Next i
+    End Sub
+
+    ''' <summary>
+    ''' Type 0 adds sales columns and type 1 adds stock, both read from gudtOutTable_1. Any other
+    ''' type leaves the table unchanged.
+    ''' </summary>
+    Private Sub subdtbData_To_dtbMain_Syori(ByVal intType As Integer)
+        Dim i As Integer
+        Dim drwWork_Row As DataRow
+
+        With gFrm集計明細
+            Select Case intType
+                Case 0, 1
+                    For i = 0 To .gudtOutTable_1.Rows.Count - 1
+                        drwWork_Row = .gudtOutTable_1.Rows(i)
+                        subRowData_Syori(intType, drwWork_Row)
+                    Next i
+                Case Else
+
+            End Select
+        End With
+    End Sub
+
+    Private Sub subRowData_Syori(ByVal intTYpe As Integer, ByVal dROW As DataRow)
+        Dim Keys(0) As Object
+        Dim drwFind As DataRow
+
+        With gItemData
+            .intBUMON = CType(dROW("GBUMON"), Integer)
+
+            Keys(0) = .intBUMON
+        End With
+
+        ' Rows.Find needs the primary key set in subMainDataTable_Set. Without it, DataTable
+        ' throws instead of returning Nothing.
+        drwFind = gdtbMain.Rows.Find(Keys)
+
+        ' The first data row for a department creates its row. Later rows for the same department
+        ' add into it.
+        If drwFind Is Nothing = True Then
+            subMain_Insert(intTYpe, dROW)
+        Else
+            Select Case intTYpe
+                Case 0
+                    subMain_Update(drwFind, dROW)
+                Case 1
+                    subMain_Update_Zaiko(drwFind, dROW)
+            End Select
+        End If
+    End Sub
+
+    Private Sub subMain_Insert(ByVal intType As Integer, ByVal dRow As DataRow)
+        Dim drwNeW As DataRow
+
+        drwNeW = gdtbMain.NewRow
+
+        With gItemData
+            drwNeW("BUMON") = .intBUMON
+
+            If .intBUMON < 90 Then
+                drwNeW("SUB") = 0
+            Else
+                drwNeW("SUB") = 1
+            End If
+
+            ' This department was not seeded from gdtbBumon_Sub, so its name is looked up here.
+            drwNeW("NAME") = gFnc部門名称取得(.intBUMON)
+        End With
+        Select Case intType
+            Case 0
+                subMain_Update(drwNeW, dRow)
+            Case 1
+                subMain_Update_Zaiko(drwNeW, dRow)
+        End Select
+
+        ' The row is added only after the first amounts are set, so a row never joins the table
+        ' with only its key filled.
+        gdtbMain.Rows.Add(drwNeW)
+    End Sub
+
+    Private Sub subMain_Update(ByVal rowFind As DataRow, ByVal dRow As DataRow)
+        Dim curSORI As Decimal
+        Dim curURKEI As Decimal
+        Dim curUKEI As Decimal
+        Dim curLOSS As Decimal
+        Dim curHINKU As Decimal
+
+        ' These fields must be non-null numbers, because a DBNull value fails the conversion to
+        ' Decimal.
+        curSORI = dRow.Item("URIALL_SORI")
+        curURKEI = dRow.Item("URIALL_URKEI")
+        curLOSS = dRow.Item("URIALL_UNEBIK")
+        curUKEI = dRow.Item("URIALL_UKEI")
+
+        curHINKU = CInt(dRow.Item("GHINKUBN"))
+
+        ' Column 0 is the department total over all product categories. Each row also adds to
+        ' exactly one category column chosen by GHINKUBN. For example, GHINKUBN 11 with
+        ' URIALL_URKEI 500 adds 500 to both URKEI0 and URKEI2.
+        rowFind("URKEI0") = CDec(rowFind("URKEI0")) + curURKEI
+        rowFind("SORI0") = CDec(rowFind("SORI0")) + curSORI
+        rowFind("LOSS0") = CDec(rowFind("LOSS0")) + curLOSS
+        rowFind("UKEI0") = CDec(rowFind("UKEI0")) + curUKEI
+
+        Select Case curHINKU
+            Case 65
+                rowFind("URKEI1") = CDec(rowFind("URKEI1")) + curURKEI
+                rowFind("SORI1") = CDec(rowFind("SORI1")) + curSORI
+                rowFind("LOSS1") = CDec(rowFind("LOSS1")) + curLOSS
+                rowFind("UKEI1") = CDec(rowFind("UKEI1")) + curUKEI
+            Case 11
+                rowFind("URKEI2") = CDec(rowFind("URKEI2")) + curURKEI
+                rowFind("SORI2") = CDec(rowFind("SORI2")) + curSORI
+                rowFind("LOSS2") = CDec(rowFind("LOSS2")) + curLOSS
+                rowFind("UKEI2") = CDec(rowFind("UKEI2")) + curUKEI
+            Case 55
+                rowFind("URKEI3") = CDec(rowFind("URKEI3")) + curURKEI
+                rowFind("SORI3") = CDec(rowFind("SORI3")) + curSORI
+                rowFind("LOSS3") = CDec(rowFind("LOSS3")) + curLOSS
+                rowFind("UKEI3") = CDec(rowFind("UKEI3")) + curUKEI
+            Case 80
+                rowFind("URKEI4") = CDec(rowFind("URKEI4")) + curURKEI
+                rowFind("SORI4") = CDec(rowFind("SORI4")) + curSORI
+                rowFind("LOSS4") = CDec(rowFind("LOSS4")) + curLOSS
+                rowFind("UKEI4") = CDec(rowFind("UKEI4")) + curUKEI
+            Case 99
+                rowFind("URKEI5") = CDec(rowFind("URKEI5")) + curURKEI
+                rowFind("SORI5") = CDec(rowFind("SORI5")) + curSORI
+                rowFind("LOSS5") = CDec(rowFind("LOSS5")) + curLOSS
+                rowFind("UKEI5") = CDec(rowFind("UKEI5")) + curUKEI
+            Case 90
+                rowFind("URKEI6") = CDec(rowFind("URKEI6")) + curURKEI
+                rowFind("SORI6") = CDec(rowFind("SORI6")) + curSORI
+                rowFind("LOSS6") = CDec(rowFind("LOSS6")) + curLOSS
+                rowFind("UKEI6") = CDec(rowFind("UKEI6")) + curUKEI
+            ' Any GHINKUBN not listed above is added to column 7, so the category columns always
+            ' add up to column 0.
+            Case Else
+                rowFind("URKEI7") = CDec(rowFind("URKEI7")) + curURKEI
+                rowFind("SORI7") = CDec(rowFind("SORI7")) + curSORI
+                rowFind("LOSS7") = CDec(rowFind("LOSS7")) + curLOSS
+                rowFind("UKEI7") = CDec(rowFind("UKEI7")) + curUKEI
+        End Select
+    End Sub
+
+    Private Sub subMain_Update_Zaiko(ByVal rowFind As DataRow, ByVal dRow As DataRow)
+        Dim curURKEI As Decimal
+        Dim curHINKU As Decimal
+
+        ' Stock comes from TOT1_UKEI and goes into the ZAIK columns. It is split by category the
+        ' same way as the sales totals.
+        curURKEI = dRow.Item("TOT1_UKEI")
+        curHINKU = CInt(dRow.Item("GHINKUBN"))
+
+        rowFind("ZAIK0") = CDec(rowFind("ZAIK0")) + curURKEI
+
+        Select Case curHINKU
+            Case 65
+                rowFind("ZAIK1") = CDec(rowFind("ZAIK1")) + curURKEI
+            Case 11
+                rowFind("ZAIK2") = CDec(rowFind("ZAIK2")) + curURKEI
+            Case 55
+                rowFind("ZAIK3") = CDec(rowFind("ZAIK3")) + curURKEI
+            Case 80
+                rowFind("ZAIK4") = CDec(rowFind("ZAIK4")) + curURKEI
+            Case 99
+                rowFind("ZAIK5") = CDec(rowFind("ZAIK5")) + curURKEI
+            Case 90
+                rowFind("ZAIK6") = CDec(rowFind("ZAIK6")) + curURKEI
+            Case Else
+                rowFind("ZAIK7") = CDec(rowFind("ZAIK7")) + curURKEI
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Clear removes rows but keeps columns. Running this a second time on the same table would add
+    ''' columns with names that already exist, which throws. Run it once, on a table that has no
+    ''' columns.
+    ''' </summary>
+    Private Sub subMainDataTable_Set()
+        gdtbMain.Clear()
+
+        Dim Keys(0) As DataColumn
+
+        ' With BUMON as the primary key, Rows.Add throws a ConstraintException on a repeated
+        ' department. So gdtbBumon_Sub must list each department only once.
+        Keys(0) = gdtbMain.Columns.Add("BUMON", GetType(Integer))
+        ' Every column gets a default, so a new row reads 0 or an empty name rather than DBNull.
+        ' The CDec sums in subMain_Update and subMain_Update_Zaiko depend on this.
+        gdtbMain.Columns("BUMON").DefaultValue = 0
+
+        gdtbMain.PrimaryKey = Keys
+
+        gdtbMain.Columns.Add("SUB", GetType(Integer))
+        gdtbMain.Columns("SUB").DefaultValue = 0
+        gdtbMain.Columns.Add("NAME", GetType(String))
+        gdtbMain.Columns("NAME").DefaultValue = ""
+        gdtbMain.Columns.Add("URKEI0", GetType(Decimal))
+        gdtbMain.Columns("URKEI0").DefaultValue = 0
+        gdtbMain.Columns.Add("SORI0", GetType(Decimal))
+        gdtbMain.Columns("SORI0").DefaultValue = 0
+        gdtbMain.Columns.Add("LOSS0", GetType(Decimal))
+        gdtbMain.Columns("LOSS0").DefaultValue = 0
+        gdtbMain.Columns.Add("ZAIK0", GetType(Decimal))
+        gdtbMain.Columns("ZAIK0").DefaultValue = 0
+        gdtbMain.Columns.Add("UKEI0", GetType(Decimal))
+        gdtbMain.Columns("UKEI0").DefaultValue = 0
+        gdtbMain.Columns.Add("URKEI1", GetType(Decimal))
+        gdtbMain.Columns("URKEI1").DefaultValue = 0
+        gdtbMain.Columns.Add("SORI1", GetType(Decimal))
+        gdtbMain.Columns("SORI1").DefaultValue = 0
+        gdtbMain.Columns.Add("LOSS1", GetType(Decimal))
+        gdtbMain.Columns("LOSS1").DefaultValue = 0
+        gdtbMain.Columns.Add("ZAIK1", GetType(Decimal))
+        gdtbMain.Columns("ZAIK1").DefaultValue = 0
+        gdtbMain.Columns.Add("UKEI1", GetType(Decimal))
+        gdtbMain.Columns("UKEI1").DefaultValue = 0
+        gdtbMain.Columns.Add("URKEI2", GetType(Decimal))
+        gdtbMain.Columns("URKEI2").DefaultValue = 0
+        gdtbMain.Columns.Add("SORI2", GetType(Decimal))
+        gdtbMain.Columns("SORI2").DefaultValue = 0
+        gdtbMain.Columns.Add("LOSS2", GetType(Decimal))
+        gdtbMain.Columns("LOSS2").DefaultValue = 0
+        gdtbMain.Columns.Add("ZAIK2", GetType(Decimal))
+        gdtbMain.Columns("ZAIK2").DefaultValue = 0
+        gdtbMain.Columns.Add("UKEI2", GetType(Decimal))
+        gdtbMain.Columns("UKEI2").DefaultValue = 0
+        gdtbMain.Columns.Add("URKEI3", GetType(Decimal))
+        gdtbMain.Columns("URKEI3").DefaultValue = 0
+        gdtbMain.Columns.Add("SORI3", GetType(Decimal))
+        gdtbMain.Columns("SORI3").DefaultValue = 0
+        gdtbMain.Columns.Add("LOSS3", GetType(Decimal))
+        gdtbMain.Columns("LOSS3").DefaultValue = 0
+        gdtbMain.Columns.Add("ZAIK3", GetType(Decimal))
+        gdtbMain.Columns("ZAIK3").DefaultValue = 0
+        gdtbMain.Columns.Add("UKEI3", GetType(Decimal))
+        gdtbMain.Columns("UKEI3").DefaultValue = 0
+        gdtbMain.Columns.Add("URKEI4", GetType(Decimal))
+        gdtbMain.Columns("URKEI4").DefaultValue = 0
+        gdtbMain.Columns.Add("SORI4", GetType(Decimal))
+        gdtbMain.Columns("SORI4").DefaultValue = 0
+        gdtbMain.Columns.Add("LOSS4", GetType(Decimal))
+        gdtbMain.Columns("LOSS4").DefaultValue = 0
+        gdtbMain.Columns.Add("ZAIK4", GetType(Decimal))
+        gdtbMain.Columns("ZAIK4").DefaultValue = 0
+        gdtbMain.Columns.Add("UKEI4", GetType(Decimal))
+        gdtbMain.Columns("UKEI4").DefaultValue = 0
+        gdtbMain.Columns.Add("URKEI5", GetType(Decimal))
+        gdtbMain.Columns("URKEI5").DefaultValue = 0
+        gdtbMain.Columns.Add("SORI5", GetType(Decimal))
+        gdtbMain.Columns("SORI5").DefaultValue = 0
+        gdtbMain.Columns.Add("LOSS5", GetType(Decimal))
+        gdtbMain.Columns("LOSS5").DefaultValue = 0
+        gdtbMain.Columns.Add("ZAIK5", GetType(Decimal))
+        gdtbMain.Columns("ZAIK5").DefaultValue = 0
+        gdtbMain.Columns.Add("UKEI5", GetType(Decimal))
+        gdtbMain.Columns("UKEI5").DefaultValue = 0
+        gdtbMain.Columns.Add("URKEI6", GetType(Decimal))
+        gdtbMain.Columns("URKEI6").DefaultValue = 0
+        gdtbMain.Columns.Add("SORI6", GetType(Decimal))
+        gdtbMain.Columns("SORI6").DefaultValue = 0
+        gdtbMain.Columns.Add("LOSS6", GetType(Decimal))
+        gdtbMain.Columns("LOSS6").DefaultValue = 0
+        gdtbMain.Columns.Add("ZAIK6", GetType(Decimal))
+        gdtbMain.Columns("ZAIK6").DefaultValue = 0
+        gdtbMain.Columns.Add("UKEI6", GetType(Decimal))
+        gdtbMain.Columns("UKEI6").DefaultValue = 0
+        gdtbMain.Columns.Add("URKEI7", GetType(Decimal))
+        gdtbMain.Columns("URKEI7").DefaultValue = 0
+        gdtbMain.Columns.Add("SORI7", GetType(Decimal))
+        gdtbMain.Columns("SORI7").DefaultValue = 0
+        gdtbMain.Columns.Add("LOSS7", GetType(Decimal))
+        gdtbMain.Columns("LOSS7").DefaultValue = 0
+        gdtbMain.Columns.Add("ZAIK7", GetType(Decimal))
+        gdtbMain.Columns("ZAIK7").DefaultValue = 0
+        gdtbMain.Columns.Add("UKEI7", GetType(Decimal))
+        gdtbMain.Columns("UKEI7").DefaultValue = 0
+
+        ' Columns 8 and 9 are not filled in this file, so here they only ever hold their default
+        ' 0.
+        gdtbMain.Columns.Add("URKEI8", GetType(Decimal))
+        gdtbMain.Columns("URKEI8").DefaultValue = 0
+        gdtbMain.Columns.Add("SORI8", GetType(Decimal))
+        gdtbMain.Columns("SORI8").DefaultValue = 0
+        gdtbMain.Columns.Add("LOSS8", GetType(Decimal))
+        gdtbMain.Columns("LOSS8").DefaultValue = 0
+        gdtbMain.Columns.Add("ZAIK8", GetType(Decimal))
+        gdtbMain.Columns("ZAIK8").DefaultValue = 0
+        gdtbMain.Columns.Add("UKEI8", GetType(Decimal))
+        gdtbMain.Columns("UKEI8").DefaultValue = 0
+
+        gdtbMain.Columns.Add("URKEI9", GetType(Decimal))
+        gdtbMain.Columns("URKEI9").DefaultValue = 0
+        gdtbMain.Columns.Add("SORI9", GetType(Decimal))
+        gdtbMain.Columns("SORI9").DefaultValue = 0
+        gdtbMain.Columns.Add("LOSS9", GetType(Decimal))
+        gdtbMain.Columns("LOSS9").DefaultValue = 0
+        gdtbMain.Columns.Add("ZAIK9", GetType(Decimal))
+        gdtbMain.Columns("ZAIK9").DefaultValue = 0
+        gdtbMain.Columns.Add("UKEI9", GetType(Decimal))
+        gdtbMain.Columns("UKEI9").DefaultValue = 0
+    End Sub
+
+#End Region
+
+#Region "プリント範囲フォームアクション"
+
+    Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
+        Dim ActiveRepPrint As New mFrmRptPrint
+        Dim FrmSK2512B_Set As FrmSK2512BA_設定
+        Dim intPDFFileOut As Integer
+
+        'FP用退避
+        With gFrmプリント範囲
+            ' This resets the progress bar and clears the message line before any action runs.
+            .CntFP.mcntFPintPbar(0) = 20
+            .CntFP.mcntFPintPbar(1) = 0
+
+            .CntFP.cntsubFP_Disp(6)
+
+            .CntFP.mcntFPstrMsg = ""
+
+            .CntFP.cntsubFP_Disp(5)
+
+            Select Case e
+                Case 3
+                    .lbl部門NmFrom.Text = ""
+                    .txt店舗From.Focus()
+                Case 17
+                    FrmSK2512B_Set = New FrmSK2512BA_設定
+
+                    FrmSK2512B_Set.ShowDialog()
+
+                    FrmSK2512B_Set = Nothing
+
+                    .CntFP.cntsubFP_Disp(1)
+                ' This closes the range form and then this form, keeping the user from the range
+                ' form.
+                Case 1
+                    glngIni担当者 = .glngIni担当者
+
+                    .Close()
+
+                    Me.Close()
+                Case 5
+                    'セット
+                    If fnc実行条件チェック() = True Then
+                        If Fncデータ取得実行() = True Then
+                            ' gintPrintType tells the report form what to do with the data: 1 for
+                            ' screen, 2 for printer, 3 for PDF.
+                            gintPrintType = 1
+
+                            ActiveRepPrint.ShowDialog()
+
+                            ' The dialog is released after one use, so each action opens at most
+                            ' one report.
+                            ActiveRepPrint = Nothing
+                        End If
+                    End If
+
+                Case 6
+                    If fnc実行条件チェック() = True Then
+                        If Fncデータ取得実行() = True Then
+                            gintPrintType = 2
+
+                            With gobjCommDB
+                                If .FncGET_MSG(24, 24) = True Then
+                                    gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+                                End If
+                            End With
+
+                            gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                            gFrmプリント範囲.CntFP.Refresh()
+
+                            ActiveRepPrint.ShowDialog()
+
+                            ActiveRepPrint = Nothing
+
+                            With gobjCommDB
+                                If .FncGET_MSG(25, 25) = True Then
+                                    gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+                                End If
+                            End With
+
+                            gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                        End If
+                    End If
+                Case 7
+                    If fnc実行条件チェック() = True Then
+
+                        If Fncデータ取得実行() = True Then
+
+                            With gobjCommDB
+                                If .FncGET_MSG(28, 28) = True Then
+                                    gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+                                End If
+                            End With
+                            gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+
+                            intPDFFileOut = subPDFFile_Out()
+
+
+                            ' The PDF preview opens only when subPDFFile_Out returns 0. Any other
+                            ' result skips it.
+                            If intPDFFileOut = 0 Then
+                                gintPrintType = 3
+
+                                ActiveRepPrint.ShowDialog()
+
+                                ActiveRepPrint = Nothing
+                            End If
+
+                        Else
+                            With gobjCommDB
+                                gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
+                            End With
+
+                            .CntFP.cntsubFP_Disp(5)
+                        End If
+
+                    End If
+
+                Case 8
+                    If fnc実行条件チェック() = True Then
+                        If Fncデータ取得実行() = True Then
+                            subＣＳＶ書出処理()
+
+                            .CntFP.mcntFPstrMsg = ""
+
+                            .CntFP.cntsubFP_Disp(5)
+                        End If
+                    End If
+            End Select
+
+        End With
+        e = 0
+    End Sub
+
+    '条件場チェック
+    Private Function fnc実行条件チェック() As Boolean
+        Dim blnTesutPrint As Boolean = True
+
+        With gFrmプリント範囲
+            ' While the range form still flags an input error, message 17 is shown and nothing is
+            ' fetched, printed or exported.
+            If .mblnERR_On = True Then
+                With gobjCommDB
+                    If .FncGET_MSG(17, 17) = True Then
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+                    End If
+                End With
+                .CntFP.cntsubFP_Disp(5)
+
+                blnTesutPrint = False
+                ' Exit Function skips the assignment at the end, so the result is the function's
+                ' default value, False. Callers test for True, so any change here must keep
+                ' returning False on an error.
+                Exit Function
+            End If
+        End With
+
+        fnc実行条件チェック = blnTesutPrint
+    End Function
+
+#End Region
+
+End Class
