@@ -360,7 +360,9 @@ Partial Public Class mFrmSK2512B
         End With
 
         ' This form stays disabled and tiny, and serves only as a host. Closing it once the dialog
-        ' returns triggers FormClosed, which saves the settings and releases everything.
+        ' returns triggers FormClosed, which saves the settings and releases everything. Mono ignores
+        ' Close on a disabled form, so the form is enabled first.
+        Me.Enabled = True
         Me.Close()
 
     End Sub

@@ -15,7 +15,7 @@ Imports System.Reflection
 <Assembly: System.Reflection.AssemblyCompanyAttribute("SK2512B"),  _
  Assembly: System.Reflection.AssemblyConfigurationAttribute("Debug"),  _
  Assembly: System.Reflection.AssemblyFileVersionAttribute("1.0.0.0"),  _
- Assembly: System.Reflection.AssemblyInformationalVersionAttribute("1.0.0+c7f1a1f96911b5c20130cd7e27e9de5e7b8bba2c"),  _
+ Assembly: System.Reflection.AssemblyInformationalVersionAttribute("1.0.0+464bde09012e058dd226dc73f931b758271bd09a"),  _
  Assembly: System.Reflection.AssemblyProductAttribute("SK2512B"),  _
  Assembly: System.Reflection.AssemblyTitleAttribute("SK2512B"),  _
  Assembly: System.Reflection.AssemblyVersionAttribute("1.0.0.0")> 
