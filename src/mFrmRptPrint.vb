@@ -63,7 +63,7 @@ Public Class mFrmRptPrint
 
     Private Sub mFrmRptPrint_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         ' 印刷・ＰＤＦは出力し終えているので閉じる
-        If gintPrintType <> 1 Then Me.Close()
+        If gintPrintType <> 1 Then Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub mFrmRptPrint_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown

@@ -47,6 +47,7 @@ Namespace Frm集計明細
         Public gudtOutTable_1 As New DataTable
 
         Private mblnCancelPress As Boolean
+        Private WithEvents tmrStart As New Timer With {.Interval = 50}
 
         ''' <summary>gPara基本 の番号とストアの列名</summary>
         Private Shared ReadOnly mdicColumn As New Dictionary(Of Integer, String) From {
@@ -85,15 +86,18 @@ Namespace Frm集計明細
         Public Shadows Function ShowDialog() As DialogResult
             gblnCancel = False
             mblnCancelPress = False
-            If gblnFrmDisp Then Return MyBase.ShowDialog()
+            If gblnFrmDisp Then
+                tmrStart.Start()
+                Return MyBase.ShowDialog()
+            End If
             sub集計()
             Return DialogResult.OK
         End Function
 
-        Private Sub mFrm集計明細_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
-            Me.Refresh()
+        Private Sub tmrStart_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrStart.Tick
+            tmrStart.Stop()
             sub集計()
-            Me.Close()
+            Me.DialogResult = DialogResult.OK
         End Sub
 
         Private Sub sub集計()

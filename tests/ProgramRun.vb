@@ -1,6 +1,8 @@
 Imports System.Threading
 Imports System.Reflection
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Starts the program as a user does (mFrmSK2512B with the shipped settings and store in the program's
 ''' folder) on its own UI thread, and works through steps from a timer: each step waits until its
@@ -105,6 +107,38 @@ Public Class ProgramRun
         Return f.Text
     End Function
 
+    ''' <summary>
+    ''' A timer that reads message boxes and works through the steps. A step's action may open a modal
+    ''' form (a nested message loop in which a busy timer does not tick), so a fresh timer takes over
+    ''' before each action.
+    ''' </summary>
+    Private Sub StartTimer()
+        Dim tmr As New System.Windows.Forms.Timer With {.Interval = 150}
+        AddHandler tmr.Tick,
+            Sub()
+                Try
+                    Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name.Contains("MessageBox") AndAlso f.Visible)
+                    If box IsNot Nothing Then
+                        Messages.Add(MessageText(box))
+                        tmr.Stop()
+                        StartTimer()
+                        box.Close()
+                    ElseIf mSteps.Count > 0 AndAlso mSteps.Peek().Key.Invoke() Then
+                        tmr.Stop()
+                        StartTimer()
+                        mSteps.Dequeue().Value.Invoke()
+                    End If
+                Catch ex As Exception
+                    If mError Is Nothing Then mError = ex
+                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
+                        f.Enabled = True
+                        f.Close()
+                    Next
+                End Try
+            End Sub
+        tmr.Start()
+    End Sub
+
     ''' <summary>Runs the program until it ends (all steps done and the dialog closed).</summary>
     Public Sub Run(Optional ByVal seconds As Integer = 20)
         Dim th As New Thread(
@@ -112,27 +146,8 @@ Public Class ProgramRun
                 Try
                     ' A new program run: the module's globals start as they do in a new process.
                     GetType(SK2512B.mFrmSK2512B).Assembly.GetType("SK2512B.ModSK2512BA_Main").TypeInitializer.Invoke(Nothing, Nothing)
-                    Dim tmr As New System.Windows.Forms.Timer With {.Interval = 150}
-                    AddHandler tmr.Tick,
-                        Sub()
-                            Try
-                                Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name.Contains("MessageBox") AndAlso f.Visible)
-                                If box IsNot Nothing Then
-                                    Messages.Add(MessageText(box))
-                                    box.Close()
-                                ElseIf mSteps.Count > 0 AndAlso mSteps.Peek().Key.Invoke() Then
-                                    mSteps.Dequeue().Value.Invoke()
-                                End If
-                            Catch ex As Exception
-                                If mError Is Nothing Then mError = ex
-                                For Each f As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
-                                    f.Close()
-                                Next
-                            End Try
-                        End Sub
-                    tmr.Start()
+                    StartTimer()
                     Application.Run(New SK2512B.mFrmSK2512B())
-                    tmr.Stop()
                 Catch ex As Exception
                     If mError Is Nothing Then mError = ex
                 End Try
