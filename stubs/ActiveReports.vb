@@ -404,8 +404,24 @@ End Namespace
 
 Namespace DataDynamics.ActiveReports.Export.Pdf
 
+    ''' <summary>PDF 書出し：各ページを画像にして、PDFsharp で1ページずつ置く。</summary>
     Public Class PdfExport
         Public Sub Export(ByVal doc As DataDynamics.ActiveReports.Document.Document, ByVal strFile As String)
+            Using pdf As New PdfSharp.Pdf.PdfDocument
+                For intI As Integer = 0 To doc.Pages.Count - 1
+                    Dim pg As PdfSharp.Pdf.PdfPage = pdf.AddPage()
+                    pg.Width = PdfSharp.Drawing.XUnit.FromInch(doc.PageWidth / 100)
+                    pg.Height = PdfSharp.Drawing.XUnit.FromInch(doc.PageHeight / 100)
+                    Using bmp As Bitmap = doc.FncPageImage(intI, 150), stm As New MemoryStream
+                        bmp.Save(stm, Imaging.ImageFormat.Png)
+                        stm.Position = 0
+                        Using gfx As PdfSharp.Drawing.XGraphics = PdfSharp.Drawing.XGraphics.FromPdfPage(pg), img As PdfSharp.Drawing.XImage = PdfSharp.Drawing.XImage.FromStream(stm)
+                            gfx.DrawImage(img, 0, 0, pg.Width.Point, pg.Height.Point)
+                        End Using
+                    End Using
+                Next
+                pdf.Save(strFile)
+            End Using
         End Sub
     End Class
 

@@ -15,7 +15,7 @@ Imports System.Reflection
 <Assembly: System.Reflection.AssemblyCompanyAttribute("SK2512B"),  _
  Assembly: System.Reflection.AssemblyConfigurationAttribute("Debug"),  _
  Assembly: System.Reflection.AssemblyFileVersionAttribute("1.0.0.0"),  _
- Assembly: System.Reflection.AssemblyInformationalVersionAttribute("1.0.0+78bae9df234c4f78aa04d32bd1de3e2dc01439cf"),  _
+ Assembly: System.Reflection.AssemblyInformationalVersionAttribute("1.0.0+62405e6fef73bd469dbb2cc4d6e786b0c8b02b8f"),  _
  Assembly: System.Reflection.AssemblyProductAttribute("SK2512B"),  _
  Assembly: System.Reflection.AssemblyTitleAttribute("SK2512B"),  _
  Assembly: System.Reflection.AssemblyVersionAttribute("1.0.0.0")> 
