@@ -202,7 +202,7 @@ Partial Public Class mFrmSK2512B
     ''' <summary>
     ''' Runs two modal aggregation passes, departments then products, then sorts gdtbMain and totals
     ''' its URKEI columns. Returns False if either pass is cancelled, and every later step is then
-    ''' skipped. With no rows it still returns True, and mdecRec_Cnt is 0.
+    ''' skipped. With no rows it shows message 15 and returns False, and mdecRec_Cnt is 0.
     ''' </summary>
     Private Function Fncデータ取得実行() As Boolean '各一括区分の集計処理
         Dim strSORT_Key As String
@@ -409,6 +409,7 @@ Partial Public Class mFrmSK2512B
             mdecRec_Cnt = gdtbMain.Rows.Count   '作成レコード数
             '
             If mdecRec_Cnt = 0 Then             '対象レコード無し
+                blnReturn = False
                 '
                 With gobjCommDB
                     ' With no rows, message 15 is shown and focus goes to the store field if it is

@@ -20,7 +20,8 @@ Namespace FrmPassWord
             Me.AcceptButton = btnOK
         End Sub
 
-        Private Sub mFrmPassWord_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        Private Sub mFrmPassWord_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
+            If Not Me.Visible Then Exit Sub
             txtPassWord.Text = ""
             txtPassWord.Focus()
         End Sub

@@ -105,6 +105,7 @@ Namespace Frmプリント範囲
         Private mtxtFrom(23), mtxtTo(23) As NnsTextBox.NnsTextBox
         Private mrbn(3, 8) As RadioButton
         Private mchk(2, 8) As CheckBox
+        Private mlstErr As New HashSet(Of Integer)
 
         Public Sub New()
             Me.Text = "プリント範囲"
@@ -307,7 +308,7 @@ Namespace Frmプリント範囲
 #End Region
 
 #Region "入力チェック"
-        ''' <summary>範囲・日付・大小をチェックし、エラーならパネルに表示して mblnERR_On を立てる。</summary>
+        ''' <summary>範囲・日付・大小をチェックし、エラーならパネルに表示する。エラーの項目が残る間 mblnERR_On を立てる。</summary>
         Private Sub sub入力チェック(ByVal txt As NnsTextBox.NnsTextBox)
             Dim intI As Integer = Math.Abs(CInt(txt.Tag))
             If txt.ReadOnly OrElse intI = 16 Then Exit Sub
@@ -316,12 +317,13 @@ Namespace Frmプリント範囲
             If strErr = "" AndAlso mtxtTo(intI).Visible AndAlso FncValue(mtxtFrom(intI)) > FncValue(mtxtTo(intI)) Then
                 strErr = "開始が終了を超えています。"
             End If
-            mblnERR_On = (strErr <> "")
-            If mblnERR_On Then
+            If strErr = "" Then mlstErr.Remove(intI) Else mlstErr.Add(intI)
+            mblnERR_On = (mlstErr.Count > 0)
+            If strErr <> "" Then
                 CntFP.mcntFPstrMsg = Trim(gudt項目Data(intI).mstrName) & " " & strErr
                 CntFP.cntsubFP_Disp(5)
             End If
-            If intI = 6 AndAlso Not mblnERR_On Then
+            If intI = 6 AndAlso strErr = "" Then
                 Dim objBumon As New clsBUMON.clsBUMON With {.mcnnMate = mcnnMate}
                 objBumon.mudtBUMON(0).mintBUMON = CInt(FncValue(txt部門From))
                 lbl部門NmFrom.Text = If(objBumon.fnc部門_get(), objBumon.mudtBUMON(0).mstrBUMON_NM, "")

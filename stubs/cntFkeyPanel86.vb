@@ -55,7 +55,7 @@ Namespace cntFkeyPanel86
                 Case 1
                     For intI As Integer = 1 To 24
                         With btnKey(intI)
-                            .Text = mcntFPstrL_NAME(intI).Trim & vbCrLf & mcntFPstrB_NAME(intI)
+                            .Text = mcntFPstrL_NAME(intI).Trim & " " & mcntFPstrB_NAME(intI)
                             .BackColor = mcntFPcolBColor(intI)
                             .ForeColor = mcntFPcolFColor(intI)
                             .Visible = mcntFPstrB_NAME(intI) <> ""

@@ -11,6 +11,7 @@ Imports System.Reflection
 Public Class ProgramRun
     Public ReadOnly ProgramDir As String = Application.StartupPath
     Public ReadOnly Messages As New List(Of String)
+    Public ReadOnly PanelMessages As New List(Of String)
     Public ReadOnly WorkDir As String = Path.Combine(Path.GetTempPath(), "SK2512B_test_" & Guid.NewGuid().ToString("N"))
     Private ReadOnly mSteps As New Queue(Of KeyValuePair(Of Func(Of Boolean), Action))
     Private mError As Exception
@@ -73,6 +74,10 @@ Public Class ProgramRun
     Public Sub Fetch(ByVal key As Integer, Optional ByVal salesFrom As String = "2026/12/01", Optional ByVal salesTo As String = "2026/12/31", Optional ByVal stockDate As String = "2026/12/31")
         OnForm(Of Frmプリント範囲.mFrmプリント範囲)(
             Sub(d)
+                If PanelMessages.Count = 0 Then
+                    PanelMessages.Add("")
+                    AddHandler d.CntFP.lblMsg.TextChanged, Sub() PanelMessages.Add(d.CntFP.lblMsg.Text)
+                End If
                 Type(d.txt年月日２From, salesFrom, d.txt年月日２To)
                 Type(d.txt年月日２To, salesTo, d.txt日付From)
                 Type(d.txt日付From, stockDate, d.txt年月日From)

@@ -43,4 +43,32 @@ Public Class ReportTests
                      String.Join("|", lines(3).Split("|"c).Take(6)) & "|")
         Assert.Equal("合計|630|||27%|2%|", String.Join("|", lines(7).Split("|"c).Take(6)) & "|")
     End Sub
+
+    <Fact>
+    Public Sub F6PrintsThePagesWithMessages24And25()
+        Dim run As New ProgramRun()
+        run.TickStores()
+        run.Fetch(6)
+        run.Quit()
+        run.Run()
+        Assert.Single(Directory.GetFiles(Path.Combine(run.ProgramDir, "PRINT"), "*.png"))
+        Dim shown = run.PanelMessages.Where(Function(m) m = "印刷中です。" OrElse m = "印刷が終了しました。").ToList()
+        Assert.Equal({"印刷中です。", "印刷が終了しました。"}, shown)
+    End Sub
+
+    ''' <summary>F7 cancelled writes nothing; F7 saved writes one PDF page per report page.</summary>
+    <Fact>
+    Public Sub F7WritesThePdf()
+        Dim run As New ProgramRun()
+        run.TickStores()
+        run.Fetch(7)
+        run.SaveAs(Nothing)
+        run.Await(Function() Directory.GetFiles(run.WorkDir).Length = 0 AndAlso TypeOf ProgramRun.Top() Is Frmプリント範囲.mFrmプリント範囲, Sub() ProgramRun.Press(7))
+        run.SaveAs("out")
+        run.Quit()
+        run.Run()
+        Dim pdf As String = File.ReadAllText(Path.Combine(run.WorkDir, "out.PDF"), Text.Encoding.ASCII)
+        Assert.StartsWith("%PDF", pdf)
+        Assert.Equal(1, Text.RegularExpressions.Regex.Matches(pdf, "/Type\s*/Page\b(?!s)").Count)
+    End Sub
 End Class

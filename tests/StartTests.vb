@@ -8,7 +8,7 @@ Public Class StartTests
         run.OnForm(Of Frmプリント範囲.mFrmプリント範囲)(
             Sub(d)
                 title = d.Text
-                header = d.CntHP.lblTitle.Text & "|" & d.CntHP.lblInfo.Text & "|" & String.Join(",", Enumerable.Range(1, 24).Where(Function(n) d.CntFP.btnKey(n).Enabled).Select(Function(n) d.CntFP.btnKey(n).Text.Replace(vbCrLf, " ")))
+                header = d.CntHP.lblTitle.Text & "|" & d.CntHP.lblInfo.Text & "|" & String.Join(",", Enumerable.Range(1, 24).Where(Function(n) d.CntFP.btnKey(n).Enabled).Select(Function(n) d.CntFP.btnKey(n).Text))
                 d.CntFP.btnKey(1).PerformClick()
             End Sub)
         run.Run()

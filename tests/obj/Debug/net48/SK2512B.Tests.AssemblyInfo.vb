@@ -15,7 +15,7 @@ Imports System.Reflection
 <Assembly: System.Reflection.AssemblyCompanyAttribute("SK2512B.Tests"),  _
  Assembly: System.Reflection.AssemblyConfigurationAttribute("Debug"),  _
  Assembly: System.Reflection.AssemblyFileVersionAttribute("1.0.0.0"),  _
- Assembly: System.Reflection.AssemblyInformationalVersionAttribute("1.0.0+62405e6fef73bd469dbb2cc4d6e786b0c8b02b8f"),  _
+ Assembly: System.Reflection.AssemblyInformationalVersionAttribute("1.0.0+ece4c92df13bd272c6ada90951a4e2e88f2097fb"),  _
  Assembly: System.Reflection.AssemblyProductAttribute("SK2512B.Tests"),  _
  Assembly: System.Reflection.AssemblyTitleAttribute("SK2512B.Tests"),  _
  Assembly: System.Reflection.AssemblyVersionAttribute("1.0.0.0")> 
