@@ -226,6 +226,8 @@ Namespace DataDynamics.ActiveReports
                     tb.Text = mdicSum(tb).ToString(Globalization.CultureInfo.CurrentCulture)
                 ElseIf tb IsNot Nothing AndAlso tb.SummaryType = "PageNumber" Then
                     tb.Text = CStr(Document.Pages.Count)
+                ElseIf tb IsNot Nothing AndAlso tb.SummaryType = "PageCount" Then
+                    tb.Text = "-"
                 ElseIf lbl.DataField <> "" Then
                     lbl.Text = CStr(If(FncValue(lbl.DataField), ""))
                 End If

@@ -35,6 +35,7 @@ Public Class ReportTests
         Assert.Contains("ﾙｰﾃｨﾝｸﾞ別売上構成表(Ｂ)", texts)
         Assert.Contains("売上期間: ", texts)
         Assert.Contains("2026/12/01", texts)
+        Assert.Equal({"ﾍﾟｰｼﾞ", "1", "/", "1"}, doc.Pages(0).Items.Where(Function(i) i.Kind = 0 AndAlso i.Y = 20 AndAlso i.X >= 1460).OrderBy(Function(i) i.X).Select(Function(i) i.Text))
         Dim lines = Rows(doc)
         Assert.Equal({"婦人服", "紳士服", "子供服", "小計", "雑貨", "催事", "小計", "合計"}, lines.Select(Function(r) r.Split("|"c)(0)))
         ' 婦人服: the 11 group (third) has no loss, so its loss rate is blank.
