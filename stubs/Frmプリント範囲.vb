@@ -422,12 +422,9 @@ Namespace Frmプリント範囲
             Next
         End Sub
 
-        Protected Function FncSEL_SET() As udtSEL_SET()
-            Dim udt(mintCd.Length - 1) As udtSEL_SET
-            For intI As Integer = 0 To mintCd.Length - 1
-                udt(intI).intCd = mintCd(intI) : udt(intI).blnSEL = mblnSEL(intI)
-            Next
-            Return udt
+        ''' <summary>閉じた時のコードとチェックから選択行の配列を作る。</summary>
+        Protected Function FncSET(Of T)(ByVal fncRow As Func(Of Integer, Boolean, T)) As T()
+            Return Enumerable.Range(0, mintCd.Length).Select(Function(intI) fncRow(mintCd(intI), mblnSEL(intI))).ToArray()
         End Function
     End Class
 
@@ -439,10 +436,7 @@ Namespace Frmプリント範囲
         Public Sub Sub選択(ByVal dtb As DataTable)
             Sub一覧選択(dtb)
             mintTenpo_Max = mintCd.Length
-            ReDim mudtTENPO_SET(mintTenpo_Max - 1)
-            For intI As Integer = 0 To mintTenpo_Max - 1
-                mudtTENPO_SET(intI).intCd = mintCd(intI) : mudtTENPO_SET(intI).blnTSEL = mblnSEL(intI)
-            Next
+            mudtTENPO_SET = FncSET(Function(intCd, blnSEL) New udtTENPO_SET With {.intCd = intCd, .blnTSEL = blnSEL})
         End Sub
     End Class
 
@@ -454,10 +448,7 @@ Namespace Frmプリント範囲
         Public Sub Sub選択(ByVal dtb As DataTable)
             Sub一覧選択(dtb)
             mintBumon_Max = mintCd.Length
-            ReDim mudtBUMON_SET(mintBumon_Max - 1)
-            For intI As Integer = 0 To mintBumon_Max - 1
-                mudtBUMON_SET(intI).intCd = mintCd(intI) : mudtBUMON_SET(intI).blnBSEL = mblnSEL(intI)
-            Next
+            mudtBUMON_SET = FncSET(Function(intCd, blnSEL) New udtBUMON_SET With {.intCd = intCd, .blnBSEL = blnSEL})
         End Sub
     End Class
 
@@ -469,7 +460,7 @@ Namespace Frmプリント範囲
         Public Sub Sub選択(ByVal dtb As DataTable)
             Sub一覧選択(dtb)
             mintKisetu_Max = mintCd.Length
-            mudtKISETU_SET = FncSEL_SET()
+            mudtKISETU_SET = FncSET(Function(intCd, blnSEL) New udtSEL_SET With {.intCd = intCd, .blnSEL = blnSEL})
         End Sub
     End Class
 
@@ -481,7 +472,7 @@ Namespace Frmプリント範囲
         Public Sub Sub選択(ByVal dtb As DataTable)
             Sub一覧選択(dtb)
             mintSiire_Max = mintCd.Length
-            mudtSiire_SET = FncSEL_SET()
+            mudtSiire_SET = FncSET(Function(intCd, blnSEL) New udtSEL_SET With {.intCd = intCd, .blnSEL = blnSEL})
         End Sub
     End Class
 
@@ -493,7 +484,7 @@ Namespace Frmプリント範囲
         Public Sub Sub選択(ByVal dtb As DataTable)
             Sub一覧選択(dtb)
             mintmaker_Max = mintCd.Length
-            mudtmaker_SET = FncSEL_SET()
+            mudtmaker_SET = FncSET(Function(intCd, blnSEL) New udtSEL_SET With {.intCd = intCd, .blnSEL = blnSEL})
         End Sub
     End Class
 

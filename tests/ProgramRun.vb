@@ -16,14 +16,18 @@ Public Class ProgramRun
     Private ReadOnly mSteps As New Queue(Of KeyValuePair(Of Func(Of Boolean), Action))
     Private mError As Exception
 
-    Public Sub New(Optional ByVal withSettings As Boolean = True)
+    Public Shared ReadOnly DefinitionFile As String = Path.Combine(Application.StartupPath, "INI", "SK2512B_ﾙｰﾃｨﾝｸﾞ別売上構成表.xml")
+
+    ''' <summary>Puts the shipped settings and store beside the program; the screen definition given (Shift_JIS), or none.</summary>
+    Public Sub New(Optional ByVal definition As String = Nothing)
         Dim built As String = Path.GetDirectoryName(New Uri(GetType(ProgramRun).Assembly.CodeBase).LocalPath)
         For Each sub_ As String In {"INI", "data", "PRINT"}
             If Directory.Exists(Path.Combine(ProgramDir, sub_)) Then Directory.Delete(Path.Combine(ProgramDir, sub_), True)
         Next
         Directory.CreateDirectory(Path.Combine(ProgramDir, "INI"))
         Directory.CreateDirectory(Path.Combine(ProgramDir, "data"))
-        If withSettings Then File.Copy(Path.Combine(built, "INI", "初期設定.xml"), Path.Combine(ProgramDir, "INI", "初期設定.xml"))
+        File.Copy(Path.Combine(built, "INI", "初期設定.xml"), Path.Combine(ProgramDir, "INI", "初期設定.xml"))
+        If definition IsNot Nothing Then File.WriteAllText(DefinitionFile, definition, Text.Encoding.GetEncoding("Shift_JIS"))
         File.Copy(Path.Combine(built, "data", "SK2512B_store.xml"), Path.Combine(ProgramDir, "data", "SK2512B_store.xml"))
         Directory.CreateDirectory(WorkDir)
     End Sub
