@@ -11,6 +11,7 @@ Public Class CsvTests
         run.SaveAs("out.csv")
         run.Quit()
         run.Run()
+        Assert.Contains("<XmlCSV_WRITE_PATHLast>" & run.WorkDir & "</XmlCSV_WRITE_PATHLast>", run.Settings())
         Return File.ReadAllLines(Path.Combine(run.WorkDir, "out.csv"), SJis)
     End Function
 
