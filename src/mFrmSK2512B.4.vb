@@ -411,7 +411,7 @@ Partial Public Class mFrmSK2512B
 
                             ' The dialog is released after one use, so each action opens at most
                             ' one report.
-                            ActiveRepPrint = Nothing
+                            ActiveRepPrint.Dispose()
                         End If
                     End If
 
@@ -431,7 +431,7 @@ Partial Public Class mFrmSK2512B
 
                             ActiveRepPrint.ShowDialog()
 
-                            ActiveRepPrint = Nothing
+                            ActiveRepPrint.Dispose()
 
                             With gobjCommDB
                                 If .FncGET_MSG(25, 25) = True Then
@@ -464,7 +464,7 @@ Partial Public Class mFrmSK2512B
 
                                 ActiveRepPrint.ShowDialog()
 
-                                ActiveRepPrint = Nothing
+                                ActiveRepPrint.Dispose()
                             End If
 
                         Else

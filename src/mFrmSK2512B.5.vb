@@ -396,15 +396,15 @@ Partial Public Class mFrmSK2512B
                         drowMain("Y_RANKU") = 1 'ＩＮＴ型
                     End If
                 Else
-                    ' Here the earliest positions get Y_RANKU 1 and later ones 3. With Work_dec
-                    ' 100, A 70 and B 90, positions 1 to 9 get 1, 10 to 29 get 2, and 30 on get 3.
+                    ' As in the vertical pass, the earliest positions get Y_RANKU 3 and later ones 1. With
+                    ' Work_dec 100, A 70 and B 90, positions 1 to 9 get 3, 10 to 29 get 2, and 30 on get 1.
                     wk_dec比較 = wk_dec比較 + 1
                     If Work_dec - u_ritu > wk_dec比較 Then
-                        drowMain("Y_RANKU") = 1 'ＩＮＴ型
+                        drowMain("Y_RANKU") = 3 'ＩＮＴ型
                     ElseIf Work_dec - s_ritu > wk_dec比較 Then
                         drowMain("Y_RANKU") = 2 'ＩＮＴ型
                     Else
-                        drowMain("Y_RANKU") = 3 'ＩＮＴ型
+                        drowMain("Y_RANKU") = 1 'ＩＮＴ型
                     End If
                 End If
 

@@ -195,7 +195,7 @@ Namespace Frmプリント範囲
             Else
                 mtxtFrom(intI).Text = CStr(udt.mlngInitFrom) : mtxtTo(intI).Text = CStr(udt.mlngInitTo)
             End If
-            Dim intMax As Integer = If(udt.mintNoteFlag = 2, 10, udt.mintNnsMaxByte)
+            Dim intMax As Integer = If(udt.mintNoteFlag = 2, udt.mintNnsMaxByte + 2, udt.mintNnsMaxByte) ' 日付は数字と "/" 2つ
             mtxtFrom(intI).MaxLength = intMax : mtxtTo(intI).MaxLength = intMax
             If intI = 6 Then lbl部門NmFrom.SetBounds(udt.mintPosX + 260, intY + 3, 200, 20)
         End Sub

@@ -51,10 +51,10 @@ Public Class ProgramRun
         Return Application.OpenForms.OfType(Of Frmプリント範囲.mFrmプリント範囲)().FirstOrDefault()
     End Function
 
-    ''' <summary>Types into a box the way a user does: focus, text, then on to the next box.</summary>
+    ''' <summary>Types into a box the way a user does: focus, text (no more than the box takes), then on to the next box.</summary>
     Public Shared Sub Type(ByVal box As TextBox, ByVal text As String, ByVal nextBox As Control)
         box.Focus()
-        box.Text = text
+        box.Text = Strings.Left(text, box.MaxLength)
         nextBox.Focus()
     End Sub
 
