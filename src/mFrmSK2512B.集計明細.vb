@@ -350,4 +350,132 @@ L16:
 		mFrm集計明細 = Nothing
 	End Sub
 	
+#Region "範囲GET関数"
+    '''******************************************************************************
+    ''' <summary>部門_範囲_To_集計</summary>
+    ''' <remarks>部門_範囲_SETを、集計明細下限・上限値に設定する</remarks>
+    '''******************************************************************************
+    Private Sub sub部門_範囲_To_集計()
+
+        ' Rebuilds the department list from scratch on each call, keeping only the codes of
+        ' checked entries, packed from index 0. For example, checks at source positions 0, 2 and 5
+        ' give a three-element array and mintBUMON_Free_MAX = 3.
+        Dim intI As Integer
+        Dim intCNT As Integer
+
+        With gFrm集計明細
+            '集計明細
+            intCNT = -1
+
+            ' The filter flag is set even when nothing is checked. The list is then empty and the
+            ' count is 0.
+            gFrm集計明細.gPara基本(6).blnWhereFlag = True
+            ' ReDim to -1 leaves an empty array, so codes from an earlier selection never remain.
+            ReDim gFrm集計明細.mudtBUMON_SET(-1)
+            gFrm集計明細.mintBUMON_Free_MAX = 0
+            gFrm集計明細.mblnBumonFree = True
+            For intI = 0 To ModSK2512BA_Main.gFrmプリント範囲.gFrm部門選択.mintBumon_Max - 1
+                If (ModSK2512BA_Main.gFrmプリント範囲.gFrm部門選択.mudtBUMON_SET(intI).blnBSEL) Then
+                    intCNT = intCNT + 1
+                    ' intCNT starts at -1, so the count is always one more than the last index
+                    ' written.
+                    gFrm集計明細.mintBUMON_Free_MAX = intCNT + 1
+                    ' Preserve keeps the codes already copied while the array grows by one for
+                    ' each checked entry.
+                    ReDim Preserve gFrm集計明細.mudtBUMON_SET(intCNT)
+                    gFrm集計明細.mudtBUMON_SET(intCNT) = ModSK2512BA_Main.gFrmプリント範囲.gFrm部門選択.mudtBUMON_SET(intI).intCd
+                End If
+            Next
+        End With
+
+    End Sub
+    '''******************************************************************************
+    ''' <summary>仕入先_範囲_To_集計</summary>
+    ''' <remarks>仕入先_範囲_SETを、集計明細下限・上限値に設定する</remarks>
+    '''******************************************************************************
+    Private Sub sub仕入先_範囲_To_集計()
+
+        ' Same packing as the department list, using gPara基本(7) and the supplier selection.
+        Dim intI As Integer
+        Dim intCNT As Integer
+
+        With gFrm集計明細
+            '集計明細
+            intCNT = -1
+
+            gFrm集計明細.gPara基本(7).blnWhereFlag = True
+            ReDim gFrm集計明細.mudtSIIRE_SET(-1)
+            gFrm集計明細.mintSIIRE_Free_MAX = 0
+            gFrm集計明細.mblnSiireFree = True
+            For intI = 0 To ModSK2512BA_Main.gFrmプリント範囲.gFrm仕入選択.mintSiire_Max - 1
+                If (ModSK2512BA_Main.gFrmプリント範囲.gFrm仕入選択.mudtSiire_SET(intI).blnSEL) Then
+                    intCNT = intCNT + 1
+                    gFrm集計明細.mintSIIRE_Free_MAX = intCNT + 1
+                    ReDim Preserve gFrm集計明細.mudtSIIRE_SET(intCNT)
+                    gFrm集計明細.mudtSIIRE_SET(intCNT) = ModSK2512BA_Main.gFrmプリント範囲.gFrm仕入選択.mudtSiire_SET(intI).intCd
+                End If
+            Next
+        End With
+
+    End Sub
+    '''******************************************************************************
+    ''' <summary>メーカー_範囲_To_集計</summary>
+    ''' <remarks>メーカー_範囲_SETを、集計明細下限・上限値に設定する</remarks>
+    '''******************************************************************************
+    Private Sub subメーカー_範囲_To_集計()
+
+        ' Same packing as the department list, using gPara基本(8) and the maker selection.
+        Dim intI As Integer
+        Dim intCNT As Integer
+
+        With gFrm集計明細
+            '集計明細
+            intCNT = -1
+
+            gFrm集計明細.gPara基本(8).blnWhereFlag = True
+            ReDim gFrm集計明細.mudtMAKER_SET(-1)
+            gFrm集計明細.mintMAKER_Free_MAX = 0
+            gFrm集計明細.mblnMakerFree = True
+            For intI = 0 To ModSK2512BA_Main.gFrmプリント範囲.gFrmメーカー選択.mintmaker_Max - 1
+                If (ModSK2512BA_Main.gFrmプリント範囲.gFrmメーカー選択.mudtmaker_SET(intI).blnSEL) Then
+                    intCNT = intCNT + 1
+                    gFrm集計明細.mintMAKER_Free_MAX = intCNT + 1
+                    ReDim Preserve gFrm集計明細.mudtMAKER_SET(intCNT)
+                    gFrm集計明細.mudtMAKER_SET(intCNT) = ModSK2512BA_Main.gFrmプリント範囲.gFrmメーカー選択.mudtmaker_SET(intI).intCd
+                End If
+            Next
+        End With
+
+    End Sub
+    '''******************************************************************************
+    ''' <summary>季節_範囲_To_集計</summary>
+    ''' <remarks>季節_範囲_SETを、集計明細下限・上限値に設定する</remarks>
+    '''******************************************************************************
+    Private Sub sub季節_範囲_To_集計()
+
+        ' Same packing as the department list, using gPara基本(29) and the season selection.
+        Dim intI As Integer
+        Dim intCNT As Integer
+
+        With gFrm集計明細
+            '集計明細
+            intCNT = -1
+
+            gFrm集計明細.gPara基本(29).blnWhereFlag = True
+            ReDim gFrm集計明細.mudtKISETU_SET(-1)
+            gFrm集計明細.mintKISETU_Free_MAX = 0
+            gFrm集計明細.mblnKisetuFree = True
+            For intI = 0 To ModSK2512BA_Main.gFrmプリント範囲.gFrm季節選択.mintKisetu_Max - 1
+                If (ModSK2512BA_Main.gFrmプリント範囲.gFrm季節選択.mudtKISETU_SET(intI).blnSEL) Then
+                    intCNT = intCNT + 1
+                    gFrm集計明細.mintKISETU_Free_MAX = intCNT + 1
+                    ReDim Preserve gFrm集計明細.mudtKISETU_SET(intCNT)
+                    gFrm集計明細.mudtKISETU_SET(intCNT) = ModSK2512BA_Main.gFrmプリント範囲.gFrm季節選択.mudtKISETU_SET(intI).intCd
+                End If
+            Next
+        End With
+
+    End Sub
+#End Region
+
 End Class

@@ -335,4 +335,150 @@ Partial Public Class mFrmSK2512B
 		gudtラジオボックス項目Data(intJ).mstrchkNm8 = strData(38).Trim()
 
 	End Sub
+
+    ''' <summary>
+    ''' Copies one item definition row into gudt項目Data(intI). Element 0 is not read, so strData
+    ''' needs at least 19 elements (0 to 18). CInt and CLng throw on non-numeric text.
+    ''' </summary>
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+        Dim intW As Integer
+
+        intW = intI
+        gudt項目Data(intW).mstrName = strData(1)
+        gudt項目Data(intW).mintFlag = CInt(strData(2))
+        gudt項目Data(intW).mintKey = CInt(strData(3))
+        gudt項目Data(intW).mintPosX = CInt(strData(4))
+        gudt項目Data(intW).mintPosY = CInt(strData(5))
+        gudt項目Data(intW).mintIndex = CInt(strData(6))
+        gudt項目Data(intW).mintTabStop = CInt(strData(7))
+        gudt項目Data(intW).mintHome = CInt(strData(8))
+        gudt項目Data(intW).mintOrder = CInt(strData(9))
+        gudt項目Data(intW).mintNoteFlag = CInt(strData(10))
+        gudt項目Data(intW).mstrNoteContents = strData(11)
+        ' Element 12 is read only when the item is shown (mintFlag = 1); otherwise the to-text
+        ' flag is forced to 0.
+        If gudt項目Data(intW).mintFlag = 1 Then
+            gudt項目Data(intW).mintToTxtFlag = CInt(strData(12))
+        Else
+            gudt項目Data(intW).mintToTxtFlag = 0
+        End If
+        ' Item 16 keeps its initial range as text, with the To value trimmed. Every other item
+        ' needs both values to parse as Long.
+        If intI = 16 Then
+            gudt項目Data(intW).mstrInitFrom = strData(13)
+            gudt項目Data(intW).mstrInitTo = strData(14).Trim
+        Else
+            gudt項目Data(intW).mlngInitFrom = CLng(strData(13))
+            gudt項目Data(intW).mlngInitTo = CLng(strData(14))
+        End If
+        gudt項目Data(intW).mintNnsMaxByte = CInt(strData(15))
+        gudt項目Data(intW).mintCopyFlag = CInt(strData(16))
+        gudt項目Data(intW).mstrMemo1 = strData(17)
+        gudt項目Data(intW).mstrMemo2 = strData(18)
+
+    End Sub
+
+    ''' <summary>
+    ''' Copies the first five command strings into slots 1 to 5, so strData(0) goes to slot 1. Extra
+    ''' elements are ignored, and slots beyond a shorter array keep their old values.
+    ''' </summary>
+    Private Sub subＣｏｍｍａｎｄ項目定義変換処理(ByVal strData() As String)
+        Dim intI As Integer
+
+        For intI = 0 To strData.GetUpperBound(0)
+            Select Case intI
+                Case 0
+                    gudtCommandData(1).mstrConnand = strData(0)
+                Case 1
+                    gudtCommandData(2).mstrConnand = strData(1)
+                Case 2
+                    gudtCommandData(3).mstrConnand = strData(2)
+                Case 3
+                    gudtCommandData(4).mstrConnand = strData(3)
+                Case 4
+                    gudtCommandData(5).mstrConnand = strData(4)
+                Case Else
+            End Select
+        Next
+
+    End Sub
+
+    ''' <summary>
+    ''' Copies one header row. Element 0 is not read, so strData needs 31 elements (0 to 30).
+    ''' </summary>
+    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+        Dim intW As Integer
+
+        intW = intI
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm1 = strData(1)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm2 = strData(2)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm3 = strData(3)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm4 = strData(4)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm5 = strData(5)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm6 = strData(6)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm7 = strData(7)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm8 = strData(8)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm9 = strData(9)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm10 = strData(10)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm11 = strData(11)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm12 = strData(12)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm13 = strData(13)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm14 = strData(14)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm15 = strData(15)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm16 = strData(16)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm17 = strData(17)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm18 = strData(18)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm19 = strData(19)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm20 = strData(20)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm21 = strData(21)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm22 = strData(22)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm23 = strData(23)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm24 = strData(24)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm25 = strData(25)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm26 = strData(26)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm27 = strData(27)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm28 = strData(28)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm29 = strData(29)
+        gudt帳票ヘッダー項目Data(intW).mstrHeaderNm30 = strData(30)
+    End Sub
+
+    Public Structure XmlData
+        Dim Xml名称 As String
+        Dim Xmlタイトル As String
+        Dim Xml店舗 As String
+        Dim Xml年月 As String
+        Dim Xml日付 As String
+        Dim Xml大分類 As String
+        Dim Xml分類 As String
+        Dim Xml部門 As String
+        Dim Xml仕入先 As String
+        Dim Xmlメーカー As String
+
+        Dim Xml商品 As String
+        Dim Xml得意先 As String
+        Dim Xml担当者 As String
+        Dim Xmlクラス As String
+        Dim Xml委託 As String
+        Dim Xmlレポート As String
+        Dim Xmlレジ As String
+        Dim Xml品番 As String
+        Dim Xmlカラー As String
+        Dim Xmlサイズ As String
+        Dim Xml季節 As String
+        Dim Xml年月日 As String
+        Dim Xml年月日２ As String
+        Dim Xml年月日３ As String
+        Dim Xml年月日４ As String
+        Dim Xmlチェック1 As String
+        Dim Xmlチェック2 As String
+        Dim Xmlラジオ1 As String
+        Dim Xmlラジオ2 As String
+        Dim Xmlラジオ3 As String
+        Dim Xml帳票ヘッダーA As String
+        Dim Xml帳票ヘッダーB As String
+        Dim Xml帳票ヘッダーC As String
+        Dim Xml帳票ヘッダーD As String
+        Dim Xmlプリンター As String
+
+    End Structure
 End Class

@@ -7,6 +7,281 @@ Partial Public Class mFrmSK2512B
     Inherits System.Windows.Forms.Form
 
 
+    Private Sub subＣＳＶ書出処理()
+        Dim strW As String
+        Dim intI As Integer
+        Dim strW1 As String
+
+        ' Shows message 26 on the function panel before the save dialog opens.
+        With gobjCommDB
+            If .FncGET_MSG(26, 26) = True Then
+                gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+            End If
+        End With
+
+        gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+
+        ' Full-width and half-width spaces are removed from the title before use in the dialog
+        ' caption and the file name.
+        gobjCommDB.mstrCSV_Write_Title = _
+            Replace(Replace(gHeaderTitle, "　", ""), " ", "") & _
+             "ＣＳＶ書出し"
+
+        ' With the ini flag at 1, the dialog opens in the last folder used. Otherwise it opens in
+        ' the configured folder.
+        If gintIniCSV_WRITE_Last = 1 Then
+            gobjCommDB.mstrCSV_Write_Path = gstrIniCSV_WRITE_PATHLast
+        Else
+            gobjCommDB.mstrCSV_Write_Path = gstrIniCSV_WRITE_PATH
+        End If
+
+
+        ' Default file name is the title without spaces, "_", the program id and ".csv".
+        gobjCommDB.mstrCSV_Write_Name = Replace(Replace(gHeaderTitle, "　", ""), " ", "") _
+                                        & "_" & gstrPGMID & ".csv"
+
+        gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"
+        gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
+        gobjCommDB.pfcCSV_Write_Main()
+
+        strW1 = gobjCommDB.mstrCSV_Write_File_Name
+
+        '実行結果が正常の時の処理文
+        Select Case gobjCommDB.mintCSV_Write_Status
+            ' Status 0 writes the head and then the items. Status 1 and 2 show messages 21 and 22,
+            ' and any other status shows message 20.
+            Case 0
+                If fncCSV_Write_Head() = True Then
+                    If fncCSV_Write_Item() = True Then
+                        With gobjCommDB
+                            If .FncGET_MSG(27, 27) = True Then
+                                gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+                            End If
+                        End With
+
+                        gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                        ' The last folder is stored only when both the head and the item rows
+                        ' succeed.
+                        gstrIniCSV_WRITE_PATHLast = gobjCommDB.mstrCSV_Write_Path
+                    End If
+                End If
+
+            Case 1
+                With gobjCommDB
+                    If .FncGET_MSG(21, 21) = True Then
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+                    End If
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                End With
+
+            Case 2
+                With gobjCommDB
+                    If .FncGET_MSG(22, 22) = True Then
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+                    End If
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                End With
+
+            Case Else
+                With gobjCommDB
+                    If .FncGET_MSG(20, 20) = True Then
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+                    End If
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                End With
+        End Select
+    End Sub
+
+
+    ''' <summary>
+    ''' Writes the first line, the title and program id in parentheses. It passes False where every
+    ''' later row passes True. The title rows are written only if this line succeeds, and a failure
+    ''' shows message 20.
+    ''' </summary>
+    Private Function fncCSV_Write_Head() As Boolean
+        Dim strW As String
+
+        strW = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & _
+                     "(" & gstrPGMID & ")" & vbCrLf
+
+        If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, False, strW) = True Then
+            If fncCSV_Write_Title() = True Then
+                fncCSV_Write_Head = True
+            Else
+                fncCSV_Write_Head = False
+            End If
+
+        Else
+            With gobjCommDB
+                If .FncGET_MSG(20, 20) = True Then
+                    MsgBox(.mstrMsg_1)
+                End If
+            End With
+            fncCSV_Write_Head = False
+        End If
+    End Function
+
+
+    ''' <summary>
+    ''' Writes the two column title rows. Both must have the same column count so group names sit
+    ''' above their columns. Only header rows 1 and 3 are used.
+    ''' </summary>
+    Private Function fncCSV_Write_Title() As Boolean
+        Dim strWork1(8) As String
+        Dim intIndex As Integer
+        Dim intM As Integer
+        Dim intW As Integer
+        Dim strW As String
+
+
+        intIndex = 1
+        strWork1(1) = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm1
+        strWork1(2) = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm2
+        strWork1(3) = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm3
+        strWork1(4) = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm4
+        strWork1(5) = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm5
+        strWork1(6) = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm6
+        strWork1(7) = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm7
+        strWork1(8) = gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm8
+
+        strW = ""
+
+        ' Two empty cells line up with header row 3 names 1 and 2 in the next row.
+        intM = 3
+        strW = strW & ","
+        strW = strW & ","
+
+        ' Each of the eight group names is repeated seven times, giving 2 + 8 × 7 = 58 cells.
+        For intW = 1 To 8
+            strW = strW & strWork1(intW) & ","
+            strW = strW & strWork1(intW) & ","
+            strW = strW & strWork1(intW) & ","
+            strW = strW & strWork1(intW) & ","
+            strW = strW & strWork1(intW) & ","
+            strW = strW & strWork1(intW) & ","
+            strW = strW & strWork1(intW) & ","
+        Next
+
+        ' Every cell, the last included, is followed by a comma.
+        If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strW) = True Then
+
+            '------- 項目行書出し ------
+            intIndex = 3
+            strW = ""
+
+            ' Names 1 to 9 cover the first group. Each of the next seven blocks repeats names 3 to
+            ' 9, giving 9 + 7 × 7 = 58 cells, matching the row above.
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm1 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm2 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm3 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm4 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm5 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm6 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm7 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm8 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm9 & ","
+
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm3 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm4 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm5 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm6 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm7 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm8 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm9 & ","
+
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm3 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm4 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm5 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm6 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm7 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm8 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm9 & ","
+
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm3 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm4 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm5 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm6 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm7 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm8 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm9 & ","
+
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm3 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm4 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm5 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm6 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm7 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm8 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm9 & ","
+
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm3 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm4 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm5 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm6 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm7 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm8 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm9 & ","
+
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm3 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm4 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm5 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm6 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm7 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm8 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm9 & ","
+
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm3 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm4 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm5 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm6 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm7 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm8 & ","
+            strW = strW & gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm9 & ","
+
+            ' On failure, message 20 is shown in a message box, not on the function panel.
+            If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strW) = True Then
+                fncCSV_Write_Title = True
+            Else
+                With gobjCommDB
+                    If .FncGET_MSG(20, 20) = True Then
+                        MsgBox(.mstrMsg_1)
+                    End If
+                End With
+                fncCSV_Write_Title = False
+            End If
+        Else
+            With gobjCommDB
+                If .FncGET_MSG(20, 20) = True Then
+                    MsgBox(.mstrMsg_1)
+                End If
+            End With
+            fncCSV_Write_Title = False
+        End If
+
+
+    End Function
+
+    ''' <summary>
+    ''' Returns False after showing message 20 when the write fails, so the caller can stop writing
+    ''' further lines.
+    ''' </summary>
+    Private Function FncCSV_Write(ByVal strData As String) As Boolean
+        Dim blnDataSet As Boolean = True
+
+        If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData) = True Then
+
+        Else
+            With gobjCommDB
+                If .FncGET_MSG(20, 20) = True Then
+                    MsgBox(.mstrMsg_1)
+                End If
+            End With
+
+            blnDataSet = False
+        End If
+
+        FncCSV_Write = blnDataSet
+    End Function
+
     ''' <summary>
     ''' Writes one CSV line per row of gdtbMain: department code, name, then seven fields for each
     ''' of the eight groups 0 to 7. Returns True when every row was written or the table is empty,
@@ -304,5 +579,72 @@ Partial Public Class mFrmSK2512B
         Exit Function
 BAD:
     End Function
+
+#Region "ＰＤＦ書出し"
+    '''******************************************************************************
+    ''' <summary>ＰＤＦの書出し処理</summary>
+    '''******************************************************************************
+    Private Function subPDFFile_Out() As Integer
+
+        Dim strFileName As String
+        '
+        '   書出しＰＤＦファィル名を再設定する
+        '
+        gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
+        gobjCommDB.mstrCSV_Write_Path = gstrIniPDF_PATH
+        ' Full-width and half-width spaces are removed from the header title before it is joined
+        ' with the program id. A title "A B" gives "AB_" followed by gstrPGMID and ".PDF".
+        gobjCommDB.mstrCSV_Write_Name = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "_" & gstrPGMID & ".PDF"
+        gobjCommDB.mstrCSV_Write_Filter = "PDFファイル(*.pdf)|*.PDF"                     '専用ファイル
+        ' Must match the extension used in the filter and in the file name.
+        gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"  '専用ファイル判定文字
+        ' The write routine is shared with CSV output, so every setting above is reassigned before
+        ' each call. Status and chosen file name are read back afterwards.
+        gobjCommDB.pfcCSV_Write_Main()
+        '
+        '
+        strFileName = gobjCommDB.mstrCSV_Write_File_Name    'ファイル名格納
+        '
+        Select Case gobjCommDB.mintCSV_Write_Status
+
+            ' Each status shows its own message in panel slot 5. The text is replaced only when
+            ' FncGET_MSG finds the message.
+            Case 0          '書込み成功
+                With gobjCommDB
+                    If .FncGET_MSG(29, 29) = True Then
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+                    End If
+                End With
+                gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+            Case 1          '書込みキャンセル
+                With gobjCommDB
+                    If .FncGET_MSG(22, 22) = True Then
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+                    End If
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                End With
+            Case 2          '書込み失敗
+                With gobjCommDB
+                    If .FncGET_MSG(23, 23) = True Then
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+                    End If
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                End With
+            ' Any status other than 0, 1 or 2 is treated as no file name.
+            Case Else       'ファィル名無し
+
+                With gobjCommDB
+                    If .FncGET_MSG(20, 20) = True Then
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
+                    End If
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                End With
+        End Select
+
+        ' The raw status is returned so the caller can tell success (0) from cancel (1), failure
+        ' (2) and any other value.
+        Return gobjCommDB.mintCSV_Write_Status
+    End Function
+#End Region
 
 End Class
