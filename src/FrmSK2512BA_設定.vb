@@ -16,7 +16,7 @@ Partial Public Class FrmSK2512BA_設定
     ''' <summary>
     ''' Panels are set up first. The password check runs last, after the form is on screen.
     ''' </summary>
-    Private Sub FrmSK2512B_設定_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub FrmSK2512BA_設定_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         '
         CntHP.mcntHP_Init()                                         'ヘッダーパネル初期化
         CntFP.mcntFP_Init()                                         'ファンクションパネル初期化
@@ -27,18 +27,18 @@ Partial Public Class FrmSK2512BA_設定
         CntFP.mcntFPintF_FUNC(0) = True
         '------------------------------------------------------------------
         'F1　終　了   Fkey(1)
-        CntFP.mcntFPintF_FUNC(1) = True             '機能キーＯＮ
-        CntFP.mcntFPstrL_NAME(1) = "F1"             'ラベル名称（左段）
-        CntFP.mcntFPstrB_NAME(1) = "終了"           'ボタン名称
-        CntFP.mcntFPcolBColor(1) = Color.LightCoral       'ボタン背景色
-        CntFP.mcntFPcolFColor(1) = Color.Black            'ボタン前景色
+        CntFP.mcntFPintF_FUNC(F終了) = True             '機能キーＯＮ
+        CntFP.mcntFPstrL_NAME(F終了) = "F1"             'ラベル名称（左段）
+        CntFP.mcntFPstrB_NAME(F終了) = "終了"           'ボタン名称
+        CntFP.mcntFPcolBColor(F終了) = Color.LightCoral       'ボタン背景色
+        CntFP.mcntFPcolFColor(F終了) = Color.Black            'ボタン前景色
         '------------------------------------------------------------------
         'F3　中　止   Fkey(3)
-        CntFP.mcntFPintF_FUNC(3) = True             '機能キーＯＮ
-        CntFP.mcntFPstrL_NAME(3) = "F3"             'ラベル名称（左段）
-        CntFP.mcntFPstrB_NAME(3) = "中止"             'ボタン名称
-        CntFP.mcntFPcolBColor(3) = Color.LightPink        'ボタン背景色
-        CntFP.mcntFPcolFColor(3) = Color.Red              'ボタン前景色
+        CntFP.mcntFPintF_FUNC(F中止) = True             '機能キーＯＮ
+        CntFP.mcntFPstrL_NAME(F中止) = "F3"             'ラベル名称（左段）
+        CntFP.mcntFPstrB_NAME(F中止) = "中止"             'ボタン名称
+        CntFP.mcntFPcolBColor(F中止) = Color.LightPink        'ボタン背景色
+        CntFP.mcntFPcolFColor(F中止) = Color.Red              'ボタン前景色
         '------------------------------------------------------------------
         'F12　実　行   Fkey(12)
         CntFP.mcntFPintF_FUNC(F実行) = True             '機能キーＯＮ
@@ -59,7 +59,7 @@ Partial Public Class FrmSK2512BA_設定
         Call sub処理開始()
 
     End Sub
-    Private Sub FrmSK2512B_設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub FrmSK2512BA_設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' Keys.F1 is 112, so subtracting 111 maps F1 to 1 through F12 to 12, the same indexes as
         ' the constants above.
         If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then  'Ｆキー

@@ -106,7 +106,7 @@ Partial Public Class RptSK2512B_Out
         Me.Fields("HDATE").Value = Format(Now, "印字日時 : yyyy年MM月dd日 HH:mm:ss")
 
         ' プレビュー画面のプログレスバーの最大値を明細ブロックの最大行数にする
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
 
     End Sub
 

@@ -50,7 +50,6 @@ Partial Public Class RptSK2512B_Out
         Dim decSoko As Decimal = 0      'Loss率分母
         Dim decLoss1 As Decimal = 0
         Dim decW1 As Decimal = 0
-        Dim decW2 As Decimal = 0
 
         '取得データは、千円単位にする
         decuri = CDec(txtsurkei0.Text)
@@ -63,7 +62,6 @@ Partial Public Class RptSK2512B_Out
         ' by it to get their share of the first period, so it must stay the first period's value
         ' even after decuri is reused.
         decW1 = CDec(txtsurkei0.Text)
-        decW2 = CDec(txtszukei0.Text)
 
         '在庫回数、粗利率の計算
         lblsurkei0.Text = Format(decuri / 1000, "#,##0")

@@ -7,14 +7,12 @@ Partial Public Class RptSK2512B_Out
     ''' ActiveReports raises this once per detail record. Each call prints row mintI of gdtbMain and
     ''' then advances mintI, so rows come out in table order.
     ''' </summary>
-    Private Sub RptSK2512B_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
-        Dim wintBcnt0 As Integer = 0
+    Private Sub RptSK2512B_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
 
-
-        ' Reaching mintDitailMax ends the report. mintI is not advanced on this path, so later
-        ' calls also return EOF. mintDitailMax must not exceed the row count of gdtbMain, or
+        ' Reaching mintDetailMax ends the report. mintI is not advanced on this path, so later
+        ' calls also return EOF. mintDetailMax must not exceed the row count of gdtbMain, or
         ' Rows(mintI) throws.
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             eArgs.EOF = True
             Exit Sub
         End If

@@ -16,7 +16,6 @@ Partial Public Class RptSK2512B_Out
 
         Dim curAverageU As Decimal = 0
         Dim curAverageS As Decimal = 0
-        Dim curTenAve As Decimal = 0
 
         'XX期
         curUrikin = CDec(txtpurkei0.Text)
@@ -30,7 +29,6 @@ Partial Public Class RptSK2512B_Out
         ' curAverageS is set only here, from period 0 sales, and is never reassigned. It is the
         ' base for the sales ratio of periods 1 to 7, so it must be read before those blocks.
         curAverageS = CDec(txtpurkei0.Text)
-        curTenAve = CDec(txtpzukei0.Text)
 
         'XX期
         lblpurkei0.Text = Format(curUrikin / 1000, "#,##0")

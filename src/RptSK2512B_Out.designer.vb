@@ -7,7 +7,7 @@ Partial Public Class RptSK2512B_Out
     Dim i As Integer = 1
     Dim mintGyo As Integer
     Dim mintDataMax As Integer
-    Dim mintDitailMax As Integer = gdtbMain.Rows.Count
+    Dim mintDetailMax As Integer = gdtbMain.Rows.Count
     Dim mintMaxPage As Integer
     Private mintPage As Integer
     Dim mbln1LinePrint As Boolean

@@ -10,12 +10,12 @@ Partial Public Class RptSK2512B_Out
         Dim tempTitle As DataTable           'タイトル設定用DTB
         Dim lngmax As Integer
 #Region "DTBの初期設定"
-        ' Keep this name equal to the POSY column added in subdtbTilet_New_Set, or the view
+        ' Keep this name equal to the POSY column added in subdtbTitle_New_Set, or the view
         ' sort fails.
         Dim Sort As String = " POSY "
         ' The table must have no columns before this call. Columns are added without a check,
         ' so a second call on the same table fails on duplicate names.
-        subdtbTilet_New_Set(dtbTitle)
+        subdtbTitle_New_Set(dtbTitle)
 #End Region
         'タイトル情報取得
         lngmax = -1
@@ -254,7 +254,7 @@ Partial Public Class RptSK2512B_Out
     '-----------------------------------------------------------------------------------------------------
     '印字ﾃﾞｰﾀを生成するﾃﾞｰﾀｾｯﾄ印字項目の出力順序情報
     '-----------------------------------------------------------------------------------------------------
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
 
         ' Clear removes rows only and leaves existing columns in place, so the Add calls below
         ' still fail if the columns already exist.

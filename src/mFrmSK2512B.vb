@@ -212,7 +212,7 @@ Partial Public Class mFrmSK2512B
         subMainDataTable_Set()
     End Sub
 
-    Private Sub FrmSK2512B_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub mFrmSK2512B_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim int As Integer
 
         With gFrmプリント範囲

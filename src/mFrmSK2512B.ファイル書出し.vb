@@ -8,10 +8,6 @@ Partial Public Class mFrmSK2512B
 
 
     Private Sub subＣＳＶ書出処理()
-        Dim strW As String
-        Dim intI As Integer
-        Dim strW1 As String
-
         ' Shows message 26 on the function panel before the save dialog opens.
         With gobjCommDB
             If .FncGET_MSG(26, 26) = True Then
@@ -43,8 +39,6 @@ Partial Public Class mFrmSK2512B
         gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
-
-        strW1 = gobjCommDB.mstrCSV_Write_File_Name
 
         '実行結果が正常の時の処理文
         Select Case gobjCommDB.mintCSV_Write_Status
@@ -129,7 +123,6 @@ Partial Public Class mFrmSK2512B
     Private Function fncCSV_Write_Title() As Boolean
         Dim strWork1(8) As String
         Dim intIndex As Integer
-        Dim intM As Integer
         Dim intW As Integer
         Dim strW As String
 
@@ -147,7 +140,6 @@ Partial Public Class mFrmSK2512B
         strW = ""
 
         ' Two empty cells line up with header row 3 names 1 and 2 in the next row.
-        intM = 3
         strW = strW & ","
         strW = strW & ","
 
@@ -584,9 +576,8 @@ BAD:
     '''******************************************************************************
     ''' <summary>ＰＤＦの書出し処理</summary>
     '''******************************************************************************
-    Private Function subPDFFile_Out() As Integer
+    Private Function fncPDFFile_Out() As Integer
 
-        Dim strFileName As String
         '
         '   書出しＰＤＦファィル名を再設定する
         '
@@ -599,11 +590,10 @@ BAD:
         ' Must match the extension used in the filter and in the file name.
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"  '専用ファイル判定文字
         ' The write routine is shared with CSV output, so every setting above is reassigned before
-        ' each call. Status and chosen file name are read back afterwards.
+        ' each call. The status is read back afterwards.
         gobjCommDB.pfcCSV_Write_Main()
         '
         '
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name    'ファイル名格納
         '
         Select Case gobjCommDB.mintCSV_Write_Status
 

@@ -10,18 +10,15 @@ Imports clsTANTO
 Imports cls共通処理
 Imports cntFkeyPanel86
 Imports cntHaedPanel86
-Imports ActiveReports.Viewer
-Imports ActiveReports
-Imports ActiveReports.Export.Pdf
+Imports DataDynamics.ActiveReports.Viewer
+Imports DataDynamics.ActiveReports
+Imports DataDynamics.ActiveReports.Export.Pdf
 Imports SK2512B.mFrmSK2512B
 
 Partial Public Class mFrmSK2512B
     Inherits System.Windows.Forms.Form
 
     Sub gFrmプリント範囲_TxtIn(ByVal e As Integer)
-        Dim intI As Integer
-
-        intI = e
 
     End Sub
 
@@ -75,12 +72,6 @@ Partial Public Class mFrmSK2512B
 
     Sub gFrmプリント範囲_TxtChg(ByVal e As Integer)
 
-        With gFrmプリント範囲
-
-            Dim intW As Integer
-            intW = e
-
-        End With
     End Sub
 
     Sub gFrmプリント範囲_Lost(ByVal e As Integer)
@@ -91,11 +82,6 @@ Partial Public Class mFrmSK2512B
 
         With gFrmプリント範囲
 
-            If .mblnChk_Cancel = False Then
-                Dim intW As Integer
-                intW = e
-            End If
-
             ' Cleared on every call, so a cancel applies to one lost-focus event only.
             .mblnChk_Cancel = False
 
@@ -105,10 +91,7 @@ Partial Public Class mFrmSK2512B
 
     Sub gFrmプリント範囲_Rbn1Chg(ByVal e As Integer)
 
-        Dim intW As Integer
-        intW = e
-
-        Select Case intW
+        Select Case e
             Case 1
             Case 2
             Case 3
@@ -120,10 +103,7 @@ Partial Public Class mFrmSK2512B
 
     Sub gFrmプリント範囲_Rbn2Chg(ByVal e As Integer)
 
-        Dim intW As Integer
-        intW = e
-
-        Select Case intW
+        Select Case e
             Case 1
             Case 2
             Case 3
@@ -133,10 +113,7 @@ Partial Public Class mFrmSK2512B
     End Sub
 
     Sub gFrmプリント範囲_Rbn3Chg(ByVal e As Integer)
-        Dim intI As Integer
-
-        intI = e
-        Select Case intI
+        Select Case e
             Case 1
             Case 2
             Case 3
@@ -146,10 +123,7 @@ Partial Public Class mFrmSK2512B
     End Sub
 
     Sub gFrmプリント範囲_Chk1Chg(ByVal e As Integer)
-        Dim intI As Integer
-
-        intI = e
-        Select Case intI
+        Select Case e
             Case 1
             Case 2
             Case 3
@@ -160,10 +134,7 @@ Partial Public Class mFrmSK2512B
     End Sub
 
     Sub gFrmプリント範囲_Chk2Chg(ByVal e As Integer)
-        Dim intI As Integer
-
-        intI = e
-        Select Case intI
+        Select Case e
             Case 1
             Case 2
             Case 3
@@ -182,10 +153,7 @@ Partial Public Class mFrmSK2512B
 
         With gFrmプリント範囲
 
-            Dim intW As Integer
-            intW = e
-
-            Select Case intW
+            Select Case e
 
                 ' Index 5 is store, 102 department, 105 season. Each flag is set only after its
                 ' selection returns, so if the selection throws, it runs again on the next focus.
@@ -312,10 +280,10 @@ Partial Public Class mFrmSK2512B
                             End With
                             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
 
-                            intPDFFileOut = subPDFFile_Out()
+                            intPDFFileOut = fncPDFFile_Out()
 
 
-                            ' The PDF preview opens only when subPDFFile_Out returns 0. Any other
+                            ' The PDF preview opens only when fncPDFFile_Out returns 0. Any other
                             ' result skips it.
                             If intPDFFileOut = 0 Then
                                 gintPrintType = 3
@@ -348,12 +316,11 @@ Partial Public Class mFrmSK2512B
             End Select
 
         End With
-        e = 0
     End Sub
 
     '条件場チェック
     Private Function fnc実行条件チェック() As Boolean
-        Dim blnTesutPrint As Boolean = True
+        Dim blnTestPrint As Boolean = True
 
         With gFrmプリント範囲
             ' While the range form still flags an input error, message 17 is shown and nothing is
@@ -366,7 +333,7 @@ Partial Public Class mFrmSK2512B
                 End With
                 .CntFP.cntsubFP_Disp(5)
 
-                blnTesutPrint = False
+                blnTestPrint = False
                 ' Exit Function skips the assignment at the end, so the result is the function's
                 ' default value, False. Callers test for True, so any change here must keep
                 ' returning False on an error.
@@ -374,7 +341,7 @@ Partial Public Class mFrmSK2512B
             End If
         End With
 
-        fnc実行条件チェック = blnTesutPrint
+        fnc実行条件チェック = blnTestPrint
     End Function
 
 #End Region

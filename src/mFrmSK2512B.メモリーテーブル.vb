@@ -56,12 +56,12 @@ Partial Public Class mFrmSK2512B
         End With
     End Sub
 
-    Private Sub subRowData_Syori(ByVal intTYpe As Integer, ByVal dROW As DataRow)
+    Private Sub subRowData_Syori(ByVal intType As Integer, ByVal dRow As DataRow)
         Dim Keys(0) As Object
         Dim drwFind As DataRow
 
         With gItemData
-            .intBUMON = CType(dROW("GBUMON"), Integer)
+            .intBUMON = CType(dRow("GBUMON"), Integer)
 
             Keys(0) = .intBUMON
         End With
@@ -73,44 +73,44 @@ Partial Public Class mFrmSK2512B
         ' The first data row for a department creates its row. Later rows for the same department
         ' add into it.
         If drwFind Is Nothing = True Then
-            subMain_Insert(intTYpe, dROW)
+            subMain_Insert(intType, dRow)
         Else
-            Select Case intTYpe
+            Select Case intType
                 Case 0
-                    subMain_Update(drwFind, dROW)
+                    subMain_Update(drwFind, dRow)
                 Case 1
-                    subMain_Update_Zaiko(drwFind, dROW)
+                    subMain_Update_Zaiko(drwFind, dRow)
             End Select
         End If
     End Sub
 
     Private Sub subMain_Insert(ByVal intType As Integer, ByVal dRow As DataRow)
-        Dim drwNeW As DataRow
+        Dim drwNew As DataRow
 
-        drwNeW = gdtbMain.NewRow
+        drwNew = gdtbMain.NewRow
 
         With gItemData
-            drwNeW("BUMON") = .intBUMON
+            drwNew("BUMON") = .intBUMON
 
             If .intBUMON < 90 Then
-                drwNeW("SUB") = 0
+                drwNew("SUB") = 0
             Else
-                drwNeW("SUB") = 1
+                drwNew("SUB") = 1
             End If
 
             ' This department was not seeded from gdtbBumon_Sub, so its name is looked up here.
-            drwNeW("NAME") = gFnc部門名称取得(.intBUMON)
+            drwNew("NAME") = gFnc部門名称取得(.intBUMON)
         End With
         Select Case intType
             Case 0
-                subMain_Update(drwNeW, dRow)
+                subMain_Update(drwNew, dRow)
             Case 1
-                subMain_Update_Zaiko(drwNeW, dRow)
+                subMain_Update_Zaiko(drwNew, dRow)
         End Select
 
         ' The row is added only after the first amounts are set, so a row never joins the table
         ' with only its key filled.
-        gdtbMain.Rows.Add(drwNeW)
+        gdtbMain.Rows.Add(drwNew)
     End Sub
 
     Private Sub subMain_Update(ByVal rowFind As DataRow, ByVal dRow As DataRow)
@@ -179,31 +179,31 @@ Partial Public Class mFrmSK2512B
     End Sub
 
     Private Sub subMain_Update_Zaiko(ByVal rowFind As DataRow, ByVal dRow As DataRow)
-        Dim curURKEI As Decimal
+        Dim curZAIK As Decimal
         Dim curHINKU As Decimal
 
         ' Stock comes from TOT1_UKEI and goes into the ZAIK columns. It is split by category the
         ' same way as the sales totals.
-        curURKEI = dRow.Item("TOT1_UKEI")
+        curZAIK = dRow.Item("TOT1_UKEI")
         curHINKU = CInt(dRow.Item("GHINKUBN"))
 
-        rowFind("ZAIK0") = CDec(rowFind("ZAIK0")) + curURKEI
+        rowFind("ZAIK0") = CDec(rowFind("ZAIK0")) + curZAIK
 
         Select Case curHINKU
             Case 65
-                rowFind("ZAIK1") = CDec(rowFind("ZAIK1")) + curURKEI
+                rowFind("ZAIK1") = CDec(rowFind("ZAIK1")) + curZAIK
             Case 11
-                rowFind("ZAIK2") = CDec(rowFind("ZAIK2")) + curURKEI
+                rowFind("ZAIK2") = CDec(rowFind("ZAIK2")) + curZAIK
             Case 55
-                rowFind("ZAIK3") = CDec(rowFind("ZAIK3")) + curURKEI
+                rowFind("ZAIK3") = CDec(rowFind("ZAIK3")) + curZAIK
             Case 80
-                rowFind("ZAIK4") = CDec(rowFind("ZAIK4")) + curURKEI
+                rowFind("ZAIK4") = CDec(rowFind("ZAIK4")) + curZAIK
             Case 99
-                rowFind("ZAIK5") = CDec(rowFind("ZAIK5")) + curURKEI
+                rowFind("ZAIK5") = CDec(rowFind("ZAIK5")) + curZAIK
             Case 90
-                rowFind("ZAIK6") = CDec(rowFind("ZAIK6")) + curURKEI
+                rowFind("ZAIK6") = CDec(rowFind("ZAIK6")) + curZAIK
             Case Else
-                rowFind("ZAIK7") = CDec(rowFind("ZAIK7")) + curURKEI
+                rowFind("ZAIK7") = CDec(rowFind("ZAIK7")) + curZAIK
         End Select
     End Sub
 

@@ -147,7 +147,7 @@ Partial Public Class mFrmSK2512B
         Dim dinsu As Integer
         Dim dtbMainbk As DataTable
         Dim drowMain As DataRow
-        Dim ZZZZ As String = ""
+        Dim strSORT_Key As String = ""
 
         '計算用変数セット
         pri = gintRank_A
@@ -156,28 +156,28 @@ Partial Public Class mFrmSK2512B
         '条件切り換え
         Select Case gintRbn1_Type
             Case Is = 1 '計量件数 
-                ZZZZ = " U_KOSU DESC , U_URKEI DESC　"
+                strSORT_Key = " U_KOSU DESC , U_URKEI DESC　"
                 Work_dec = gdecTU_Kosu
             Case Is = 2 '計量売上
-                ZZZZ = " U_URKEI DESC , U_KOSU DESC "
+                strSORT_Key = " U_URKEI DESC , U_KOSU DESC "
                 Work_dec = gdecTU_URkei
             Case Is = 3 'F素材件数 
-                ZZZZ = " S_KOSU DESC , S_UKEI DESC "
+                strSORT_Key = " S_KOSU DESC , S_UKEI DESC "
                 Work_dec = gdecTS_Kosu
             Case Is = 4 'F素材売上
-                ZZZZ = " S_UKEI DESC , S_KOSU DESC "
+                strSORT_Key = " S_UKEI DESC , S_KOSU DESC "
                 Work_dec = gdecTS_Ukei
             Case Is = 5  '総件数
-                ZZZZ = " Z_KOSU DESC , Z_UKEI DESC "
+                strSORT_Key = " Z_KOSU DESC , Z_UKEI DESC "
                 Work_dec = gdecTZ_Kosu
             Case Is = 6 '総売上
-                ZZZZ = " Z_UKEI DESC , Z_KOSU DESC "
+                strSORT_Key = " Z_UKEI DESC , Z_KOSU DESC "
                 Work_dec = gdecTZ_Ukei
             Case Is = 7 'F素材率
-                ZZZZ = " A_RITU DESC , A_KIN  DESC "
+                strSORT_Key = " A_RITU DESC , A_KIN  DESC "
                 Work_dec = gdecTA_ritu
             Case Is = 8 'F素材売上率
-                ZZZZ = " A_KIN  DESC　, A_RITU DESC "
+                strSORT_Key = " A_KIN  DESC　, A_RITU DESC "
                 Work_dec = gdecTA_kin
         End Select
 
@@ -194,7 +194,7 @@ Partial Public Class mFrmSK2512B
         ' 設定されたソート順にデータコピー
         '================================================================
         '
-        dtvMainSort.Sort = ZZZZ
+        dtvMainSort.Sort = strSORT_Key
         For Each mrow As DataRowView In dtvMainSort
             dtbMainbk.ImportRow(mrow.Row)
         Next
@@ -300,7 +300,7 @@ Partial Public Class mFrmSK2512B
         Dim dinsu As Integer
         Dim dtbMainbk As DataTable
         Dim drowMain As DataRow
-        Dim ZZZZ As String = ""
+        Dim strSORT_Key As String = ""
 
         '計算用変数セット
         pri = gintRank_A
@@ -309,28 +309,28 @@ Partial Public Class mFrmSK2512B
         ' 分類No条件（始まり）
         Select Case gintRbn3_Type
             Case Is = 1 '計量件数 
-                ZZZZ = " U_KOSU DESC , U_URKEI DESC　"
+                strSORT_Key = " U_KOSU DESC , U_URKEI DESC　"
                 Work_dec = gdecTU_Kosu
             Case Is = 2 '計量売上
-                ZZZZ = " U_URKEI DESC , U_KOSU DESC "
+                strSORT_Key = " U_URKEI DESC , U_KOSU DESC "
                 Work_dec = gdecTU_URkei
             Case Is = 3 'F素材件数 
-                ZZZZ = " S_KOSU DESC , S_UKEI DESC "
+                strSORT_Key = " S_KOSU DESC , S_UKEI DESC "
                 Work_dec = gdecTS_Kosu
             Case Is = 4 'F素材売上
-                ZZZZ = " S_UKEI DESC , S_KOSU DESC "
+                strSORT_Key = " S_UKEI DESC , S_KOSU DESC "
                 Work_dec = gdecTS_Ukei
             Case Is = 5 '総件数
-                ZZZZ = " Z_KOSU DESC , Z_UKEI DESC "
+                strSORT_Key = " Z_KOSU DESC , Z_UKEI DESC "
                 Work_dec = gdecTZ_Kosu
             Case Is = 6 '総売上
-                ZZZZ = " Z_UKEI DESC , Z_KOSU DESC "
+                strSORT_Key = " Z_UKEI DESC , Z_KOSU DESC "
                 Work_dec = gdecTZ_Ukei
             Case Is = 7 'F素材率
-                ZZZZ = " A_RITU DESC , A_KIN DESC  "
+                strSORT_Key = " A_RITU DESC , A_KIN DESC  "
                 Work_dec = gdecTA_ritu
             Case Is = 8 'F素材売上率
-                ZZZZ = " A_KIN  DESC　, A_RITU DESC "
+                strSORT_Key = " A_KIN  DESC　, A_RITU DESC "
                 Work_dec = gdecTA_kin
         End Select
 
@@ -346,7 +346,7 @@ Partial Public Class mFrmSK2512B
         ' 設定されたソート順にデータコピー
         '================================================================
         '
-        dtvMainSort.Sort = ZZZZ
+        dtvMainSort.Sort = strSORT_Key
         For Each mrow As DataRowView In dtvMainSort
             dtbMainbk.ImportRow(mrow.Row)
         Next
@@ -432,11 +432,11 @@ Partial Public Class mFrmSK2512B
             Dim drowMain As DataRow = gdtbMain.Rows(i)
             ' Both rank routines must have run first. A null T_RANKU or Y_RANKU throws on this
             ' conversion to Integer.
-            Dim wk_Taten As Integer = drowMain("T_RANKU")    'ＩＮＴ型
+            Dim wk_Tate As Integer = drowMain("T_RANKU")    'ＩＮＴ型
             Dim wk_Yoko As Integer = drowMain("Y_RANKU")    'ＩＮＴ型
 
             ' A rank outside 0 to 3 leaves ZONE unchanged and is counted in no zone.
-            Select Case wk_Taten
+            Select Case wk_Tate
                 Case Is = 3
                     Select Case wk_Yoko
                         Case Is = 3

@@ -229,15 +229,12 @@ Partial Public Class mFrmSK2512B
 	End Sub
 
 	''' <summary>
-	''' Copies one check box row into gudtチェックボックス項目Data(intI). strData needs at least 39 elements;
+	''' Copies one check box row into gudtチェックボックス項目Data(intJ). strData needs at least 39 elements;
 	''' a shorter row throws IndexOutOfRangeException, and a non-numeric position or size makes CInt
 	''' throw InvalidCastException. CInt reads padded numbers such as "062" as 62. The flags go
 	''' through CBool, so "0" gives False and any other number gives True.
 	''' </summary>
-	Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-
-		Dim intJ As Integer
-		intJ = intI
+	Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intJ As Integer)
 
 		gudtチェックボックス項目Data(intJ).mintFlag = CInt(strData(1))
 		' The group caption is not trimmed, so its padding stays in the value, unlike the item
@@ -286,12 +283,9 @@ Partial Public Class mFrmSK2512B
 
 	''' <summary>
 	''' Same layout and failure rules as the check box converter, writing into
-	''' gudtラジオボックス項目Data(intI).
+	''' gudtラジオボックス項目Data(intJ).
 	''' </summary>
-	Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-
-		Dim intJ As Integer
-		intJ = intI
+	Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intJ As Integer)
 
 		gudtラジオボックス項目Data(intJ).mintFlag = CInt(strData(1))
 		' The group caption keeps its padding here too, for example the two full-width spaces
@@ -337,13 +331,10 @@ Partial Public Class mFrmSK2512B
 	End Sub
 
     ''' <summary>
-    ''' Copies one item definition row into gudt項目Data(intI). Element 0 is not read, so strData
+    ''' Copies one item definition row into gudt項目Data(intW). Element 0 is not read, so strData
     ''' needs at least 19 elements (0 to 18). CInt and CLng throw on non-numeric text.
     ''' </summary>
-    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intW As Integer
-
-        intW = intI
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intW As Integer)
         gudt項目Data(intW).mstrName = strData(1)
         gudt項目Data(intW).mintFlag = CInt(strData(2))
         gudt項目Data(intW).mintKey = CInt(strData(3))
@@ -364,7 +355,7 @@ Partial Public Class mFrmSK2512B
         End If
         ' Item 16 keeps its initial range as text, with the To value trimmed. Every other item
         ' needs both values to parse as Long.
-        If intI = 16 Then
+        If intW = 16 Then
             gudt項目Data(intW).mstrInitFrom = strData(13)
             gudt項目Data(intW).mstrInitTo = strData(14).Trim
         Else
@@ -406,10 +397,7 @@ Partial Public Class mFrmSK2512B
     ''' <summary>
     ''' Copies one header row. Element 0 is not read, so strData needs 31 elements (0 to 30).
     ''' </summary>
-    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intW As Integer
-
-        intW = intI
+    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intW As Integer)
         gudt帳票ヘッダー項目Data(intW).mstrHeaderNm1 = strData(1)
         gudt帳票ヘッダー項目Data(intW).mstrHeaderNm2 = strData(2)
         gudt帳票ヘッダー項目Data(intW).mstrHeaderNm3 = strData(3)

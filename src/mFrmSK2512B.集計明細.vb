@@ -10,8 +10,8 @@ Partial Public Class mFrmSK2512B
 	''' to False. CLng throws on empty or non-numeric text, so every numeric box must hold a number.
 	''' </summary>
 	Private Sub sub集計明細_共通項目作成()
-		Dim w_date As Long
 		Dim w_DateTo As Long
+		Dim w_DateFrom As Long
 		Dim mFrm集計明細 As Frm集計明細.mFrm集計明細
 		mFrm集計明細 = gFrm集計明細
 		
@@ -299,18 +299,17 @@ L14:
 		End If
 L15: 
 		
-		' w_DateTo receives the From date and w_date the To date. Dropping the slashes turns
-		' "12/34/56" into 123456.
-		w_DateTo = CLng(Replace(gFrmプリント範囲.txt年月日From.Text, "/", ""))
-		w_date = CLng(Replace(gFrmプリント範囲.txt年月日To.Text, "/", ""))
+		' Dropping the slashes turns "12/34/56" into 123456.
+		w_DateFrom = CLng(Replace(gFrmプリント範囲.txt年月日From.Text, "/", ""))
+		w_DateTo = CLng(Replace(gFrmプリント範囲.txt年月日To.Text, "/", ""))
 		If gudt項目Data(20).mintFlag = 1 Then
 			' The date range is skipped only when From is 0 and To is 99999999 or more.
-			If w_DateTo = 0 And w_date >= 99999999 Then
+			If w_DateFrom = 0 And w_DateTo >= 99999999 Then
 				GoTo L16
 			End If
 			mFrm集計明細.gPara基本(35).blnWhereFlag = True
-			mFrm集計明細.gPara基本(35).lngFrom = w_DateTo
-			mFrm集計明細.gPara基本(35).lngTo = w_date
+			mFrm集計明細.gPara基本(35).lngFrom = w_DateFrom
+			mFrm集計明細.gPara基本(35).lngTo = w_DateTo
 		End If
 L16: 
 		mFrm集計明細 = Nothing

@@ -1,4 +1,4 @@
-''' <summary>Start and exit (issue: build, start and CI).</summary>
+''' <summary>Start and exit: the settings are read, the screen definition is written, and F1 saves the settings.</summary>
 Public Class StartTests
     <Fact>
     Public Sub StartShowsTheDialogAndF1SavesTheSettings()
